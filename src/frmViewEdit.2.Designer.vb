@@ -1,0 +1,73 @@
+Option Strict Off
+Option Explicit On
+
+Partial Class frmViewEdit
+#Region "Windows Form Designer generated code "
+	Public Sub New()
+		MyBase.New()
+		If m_vb6FormDefInstance Is Nothing Then
+			If m_InitializingDefInstance Then
+				m_vb6FormDefInstance = Me
+			Else
+				Try
+					'For the start-up form, the first instance created is the default instance.
+					If System.Reflection.Assembly.GetExecutingAssembly.EntryPoint.DeclaringType Is Me.GetType Then
+						m_vb6FormDefInstance = Me
+					End If
+				Catch
+				End Try
+			End If
+		End If
+		'This call is required by the Windows Form Designer.
+		InitializeComponent()
+	End Sub
+	'Form overrides dispose to clean up the component list.
+	Protected Overloads Overrides Sub Dispose(ByVal Disposing As Boolean)
+		If Disposing Then
+			If Not components Is Nothing Then
+				components.Dispose()
+			End If
+		End If
+		MyBase.Dispose(Disposing)
+	End Sub
+	'Required by the Windows Form Designer
+	'NOTE: The following procedure is required by the Windows Form Designer
+	'It can be modified using the Windows Form Designer.
+	'Do not modify it using the code editor.
+	<System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+		Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(frmViewEdit))
+		Me.components = New System.ComponentModel.Container
+		Me.ToolTip1 = New System.Windows.Forms.ToolTip(components)
+		Me.ToolTip1.Active = True
+		Me.RichTextBox1 = New AxRichTextLib.AxRichTextBox
+		CType(Me.RichTextBox1, System.ComponentModel.ISupportInitialize).BeginInit()
+		Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
+		Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+		Me.Text = "View/Edit SOLRAZO File"
+		Me.ClientSize = New System.Drawing.Size(626, 225)
+		Me.Location = New System.Drawing.Point(3, 99)
+		Me.Icon = CType(resources.GetObject("frmViewEdit.Icon"), System.Drawing.Icon)
+		Me.MaximizeBox = False
+		Me.MinimizeBox = False
+		Me.ShowInTaskbar = False
+		Me.Font = New System.Drawing.Font("Arial", 8!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+		Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
+		Me.BackColor = System.Drawing.SystemColors.Control
+		Me.ControlBox = True
+		Me.Enabled = True
+		Me.KeyPreview = False
+		Me.Cursor = System.Windows.Forms.Cursors.Default
+		Me.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.HelpButton = False
+		Me.WindowState = System.Windows.Forms.FormWindowState.Normal
+		Me.Name = "frmViewEdit"
+		Me.RichTextBox1.OcxState = CType(resources.GetObject("RichTextBox1.OcxState"), System.Windows.Forms.AxHost.State)
+		Me.RichTextBox1.Size = New System.Drawing.Size(619, 221)
+		Me.RichTextBox1.Location = New System.Drawing.Point(4, 2)
+		Me.RichTextBox1.TabIndex = 0
+		Me.RichTextBox1.Name = "RichTextBox1"
+		Me.Controls.Add(RichTextBox1)
+		CType(Me.RichTextBox1, System.ComponentModel.ISupportInitialize).EndInit()
+	End Sub
+#End Region 
+End Class
