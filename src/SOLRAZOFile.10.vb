@@ -349,6 +349,10 @@ Partial Friend Class SOLRAZOFile
                 'Export All boards @ components
 
                 For iBoard = 1 To Boards.Count
+                    ' Each board's nets are built afresh, so no board's nodes are written under
+                    ' another board's nets.
+                    TopNets = Nothing
+                    BottomNets = Nothing
                     ' Same board-type search as in component mode; iType ends one past Count when
                     ' no type matches.
                     For iType = 1 To BoardTypes.Count
@@ -447,10 +451,11 @@ Partial Friend Class SOLRAZOFile
 
 
                                 Dim y As Integer
-                                If NetListIdVariant(NetListIdVariant.Length - 1).iNumberOfPins < mvarNetNodeLimit Then
-                                    If CreateNetPin(sTEMP_Net_ID, NetListIdVariant.Length + 1, oNet, oTextStreamTop, oTextStreamBottom, "TOP", sCommonNet, oCommonNet) = True Then
+                                ' i is this net's slot: where the search found it, or the slot just added.
+                                If NetListIdVariant(i).iNumberOfPins < mvarNetNodeLimit Then
+                                    If CreateNetPin(sTEMP_Net_ID, NetListIdVariant(i).iNumberOfPins + 1, oNet, oTextStreamTop, oTextStreamBottom, "TOP", sCommonNet, oCommonNet) = True Then
                                         OutputStatus("Created B" & iBoard & oNet.NetName & " Net Pin at node " & oNet.PinName, ResultsObject, oTextStreamTop)
-                                        y = NetListIdVariant.Length - 1
+                                        y = i
                                         NetListIdVariant(y).iNumberOfPins = NetListIdVariant(y).iNumberOfPins + 1
 
                                     Else
@@ -523,10 +528,10 @@ Partial Friend Class SOLRAZOFile
                                     NetListIdVariant(NetListIdVariant.Length - 1).iNumberOfPins = 0
 
                                 End If
-                                If NetListIdVariant(NetListIdVariant.Length - 1).iNumberOfPins < mvarNetNodeLimit Then
-                                    If CreateNetPin(sTEMP_Net_ID, NetListIdVariant(NetListIdVariant.Length - 1).iNumberOfPins + 1, oNet, oTextStreamTop, oTextStreamBottom, "BOTTOM", sCommonNet, oCommonNet) = True Then
+                                ' i is this net's slot: where the search found it, or the slot just added.
+                                If NetListIdVariant(i).iNumberOfPins < mvarNetNodeLimit Then
+                                    If CreateNetPin(sTEMP_Net_ID, NetListIdVariant(i).iNumberOfPins + 1, oNet, oTextStreamTop, oTextStreamBottom, "BOTTOM", sCommonNet, oCommonNet) = True Then
                                         OutputStatus("Created B" & iBoard & oNet.NetName & " Net Pin at node " & oNet.PinName, ResultsObject, , oTextStreamBottom)
-                                        i = NetListIdVariant.Length - 1
                                         NetListIdVariant(i).iNumberOfPins = NetListIdVariant(i).iNumberOfPins + 1
                                     Else
                                         OutputStatus("ERROR Creating " & oNet.NetName & " Net at " & oNet.PinName, ResultsObject, , oTextStreamBottom)

@@ -83,7 +83,9 @@ Partial Friend Class SOLRAZOFile
             'INITIALIZE THE LINE NUMBER VALUE TO ZERO FOR THIS FILE.
             intLineCount = 0
             m_TopAlign1Set = False
+            m_TopAlign2Set = False
             m_BottomAlign1Set = False
+            m_BottomAlign2Set = False
 
             ' Line numbers start at 1 because the count is raised before each ReadLine. For
             ' example, the third line read is reported as "ERROR: Line: 3[...]".

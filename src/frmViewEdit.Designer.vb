@@ -17,7 +17,6 @@
         Me.ToolTip1 = New System.Windows.Forms.ToolTip(components)
         Me.ToolTip1.Active = True
         Me.RichTextBox1 = New System.Windows.Forms.RichTextBox
-        CType(Me.RichTextBox1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.Text = "View/Edit SOLRAZO File"
@@ -43,7 +42,6 @@
         Me.RichTextBox1.TabIndex = 0
         Me.RichTextBox1.Name = "RichTextBox1"
         Me.Controls.Add(RichTextBox1)
-        CType(Me.RichTextBox1, System.ComponentModel.ISupportInitialize).EndInit()
     End Sub
 #End Region 
 End Class

@@ -19,7 +19,7 @@ Friend Class frmViewEdit
 
         ' Tag must hold the file path before the form is shown; with Option Strict Off, the Object
         ' value is passed as the path string.
-        RichTextBox1.LoadFile(Tag, RichTextBoxStreamType.RichText)
+        RichTextBox1.LoadFile(Tag, RichTextBoxStreamType.PlainText)
 
         Exit Sub
 
@@ -36,8 +36,9 @@ ErrorHandler:
         ' The prompt is shown even when nothing was edited.
         If MsgBox("Do you want to save the changes to the SOLRAZO File?", MsgBoxStyle.YesNo, "SOLRAZO File Save") = MsgBoxResult.Yes Then
 
-            ' Writes to the same path in Tag, overwriting the original file.
-            RichTextBox1.SaveFile(Tag, RichTextBoxStreamType.RichText)
+            ' Writes the text back as plain text to the same path in Tag, overwriting the original
+            ' file.
+            System.IO.File.WriteAllText(Tag, RichTextBox1.Text)
 
         End If
         Exit Sub

@@ -49,6 +49,10 @@ Friend Class frmWizard
     ' set up, with some controls already changed and others not.
     On Error GoTo BadErrorHandler
 
+    ' Only the COMMON screen sorts lst1; the other screens that reuse it need their lines in the
+    ' order they add them, and the board screen's index points into Boards.
+    lst1.Sorted = False
+
     Select Case giScreenNumber
       Case SCREEN_STARTUP
         lblTitle.Visible = True
@@ -191,8 +195,8 @@ Friend Class frmWizard
           lst1.Items.Add(SOLRAZOFileClass.scNets.Item(i).ToString)
         Next i
 
-        ' Setting Sorted after the items are added sorts them alphabetically. The setting stays on
-        ' for later screens that reuse lst1 until the PROCESS case turns it off.
+        ' Setting Sorted after the items are added sorts them alphabetically. The next screen shown
+        ' turns it off again.
         lst1.Sorted = True
         lst1.Refresh()
 

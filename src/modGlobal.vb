@@ -118,7 +118,8 @@ Module modGlobal
         End If
     End Sub
     ''' <summary>
-    ''' Returns the text after the last backslash, or the whole path when it contains none.
+    ''' Returns the text after the last backslash or slash, whichever comes later, or the whole path
+    ''' when it contains neither.
     ''' </summary>
     Public Function GetFileName(ByRef sPath As String) As String
         'takes everything after the last \ or / in the path
@@ -143,9 +144,9 @@ Module modGlobal
         iBS = iLUBackSlash
 
         ' Example: C:\a\b.solrazo has length 10 and its last backslash at 5, so iLUBackSlash is 6 and
-        ' Right takes 10 - 5 = 5 characters, giving b.solrazo. With no backslash, Right asks for Len +
+        ' Right takes 10 - 5 = 5 characters, giving b.solrazo. With no separator, Right asks for Len +
         ' 1 characters and returns the whole string.
-        GetFileName = Right(sPath, Len(sPath) - (iLUBackSlash - 1))
+        GetFileName = Right(sPath, Len(sPath) - (System.Math.Max(iLUBackSlash, iLUForwardSlash) - 1))
     End Function
     ''' <summary>
     ''' Converts one coordinate between MILS, MICRONS, MM and INCHES, ignoring case. It multiplies
