@@ -7,14 +7,9 @@ Namespace Scripting
 
     Public Enum IOMode
         ForReading = 1
-        ForWriting = 2
-        ForAppending = 8
     End Enum
 
     Public Enum Tristate
-        TristateUseDefault = -2
-        TristateMixed = -2
-        TristateTrue = -1
         TristateFalse = 0
     End Enum
 
@@ -24,28 +19,19 @@ Namespace Scripting
             Return File.Exists(FileSpec)
         End Function
 
+        ''' <summary>
+        ''' The program opens files for reading only; a missing file raises FileNotFoundException.
+        ''' The reader takes the encoding from the file's byte-order mark, plain text otherwise.
+        ''' </summary>
         Public Function OpenTextFile(ByVal FileName As String, Optional ByVal IOMode As IOMode = IOMode.ForReading, Optional ByVal Create As Boolean = False, Optional ByVal Format As Tristate = Tristate.TristateFalse) As TextStream
-            If Not Create AndAlso Not File.Exists(FileName) Then
-                Throw New FileNotFoundException("File not found", FileName)
-            End If
-            If IOMode = IOMode.ForReading Then
-                Return New TextStream(New StreamReader(FileName, TextEncoding(Format)))
-            End If
-            Return New TextStream(New StreamWriter(FileName, IOMode = IOMode.ForAppending, TextEncoding(Format)))
+            Return New TextStream(New StreamReader(FileName))
         End Function
 
         Public Function CreateTextFile(ByVal FileName As String, Optional ByVal Overwrite As Boolean = True, Optional ByVal Unicode As Boolean = False) As TextStream
             If Not Overwrite AndAlso File.Exists(FileName) Then
                 Throw New IOException("File already exists: " & FileName)
             End If
-            Return New TextStream(New StreamWriter(FileName, False, TextEncoding(If(Unicode, Tristate.TristateTrue, Tristate.TristateFalse))))
-        End Function
-
-        Private Shared Function TextEncoding(ByVal Format As Tristate) As System.Text.Encoding
-            If Format = Tristate.TristateTrue Then
-                Return System.Text.Encoding.Unicode
-            End If
-            Return New System.Text.UTF8Encoding(False)
+            Return New TextStream(New StreamWriter(FileName, False, If(Unicode, System.Text.Encoding.Unicode, New System.Text.UTF8Encoding(False))))
         End Function
 
     End Class
