@@ -88,6 +88,7 @@ Public Class WizardTests
             Press(m_Wizard.cmdLeftMiddle)
             ' Only the short line's own error: a PIN whose COMP is not there yet is not one.
             Assert.Equal({"Error: SOLRAZO File Pre-Scan Line"}, oWatcher.Messages.Select(Function(s) s.Split(vbLf)(0)))
+            Assert.False(SOLRAZOFileClass.PreScanFile())
         End Using
         Dim oList As List(Of String) = Lines(m_Wizard.lst1)
         Assert.Contains("LINE 7: Incorrect Number of fields (3)", oList)
@@ -154,6 +155,8 @@ Public Class WizardTests
         Assert.Equal({"1|R1|2", "2|U1|3", "2|D1|2"}, Query(m_Database, "SELECT SeqId, Name, NumberOfPins FROM Components"))
         Assert.Equal({"1|1|GND", "1|2|VCC", "2|1|VCC", "2|2|SIG1", "2|3|GND", "3|1|GND", "3|2|SIG1"}, Query(m_Database, "SELECT CompNetId, PinNumber, NetName FROM Pins"))
         Assert.Equal(14, Query(m_Database, "SELECT RangeId FROM Ranges").Count)
+        ' A bottom component is placed mirrored, as its pins are.
+        Assert.Equal({"3250|3100", "3250|3200", "3250|3400"}, Query(m_Database, "SELECT c.X, p.X FROM Components c JOIN Pins p ON p.CompNetId = c.CompNetId WHERE c.Name = 'U1'"))
         Dim sLogs As String = Path.GetDirectoryName(m_Database)
         Assert.Contains("Component: R1", File.ReadAllText(Path.Combine(sLogs, "SOLRAZOTopLog.txt")))
         Assert.Contains("Component: U1", File.ReadAllText(Path.Combine(sLogs, "SOLRAZOBottomLog.txt")))
@@ -180,6 +183,18 @@ Public Class WizardTests
     End Sub
 
     <Fact>
+    Public Sub Process_NetTest_ABottomNetTheDatabaseRefusesIsAnError()
+        Query(m_Database, "CREATE TRIGGER Refuse BEFORE INSERT ON Components WHEN NEW.Name = 'SIG1' BEGIN SELECT RAISE(ABORT, 'refused'); END")
+        m_Wizard = OpenWizard(m_Database)
+        Dim oList As List(Of String)
+        Using oWatcher As New DialogWatcher
+            oList = Process(m_Wizard, m_File, True, 1)
+        End Using
+        Assert.Contains("ERROR Creating SIG1", oList)
+        Assert.StartsWith("Process Completed ** WITH ERRORS **", oList.Last())
+    End Sub
+
+    <Fact>
     Public Sub Process_CompletePanelNetTest_KeepsEachBoardsNodesUnderItsOwnNets()
         m_Wizard = OpenWizard(m_Database)
         Assert.StartsWith("Process Completed Successfully", Process(m_Wizard, m_File, True, -1).Last())
@@ -194,6 +209,21 @@ Public Class WizardTests
         Assert.StartsWith("Process Completed Successfully", Process(m_Wizard, m_File, False, -1).Last())
         Assert.Equal({"B1R1", "B1U1", "B1D1", "B2Q1"}, Query(m_Database, "SELECT Name FROM Components"))
         Assert.Equal({"Top1|6220|1800"}, Query(m_Database, "SELECT Name, X, Y FROM SequenceAlignments WHERE Name = 'Top1'"))
+    End Sub
+
+    <Fact>
+    Public Sub Process_CompletePanelComponentTest_Optimized_WritesEachComponentOnceInItsOrder()
+        ' A third board of the first board's type, after a board of another type.
+        Dim oLines As List(Of String) = File.ReadAllLines(m_File).ToList()
+        oLines.Insert(4, oLines(2).Replace("""B2"",""100"",""100""", """B3"",""100"",""2100"""))
+        File.WriteAllLines(m_File, oLines)
+        m_Wizard = OpenWizard(m_Database)
+        SOLRAZOFileClass.ExportOptomizeMethod = 1
+        Using oWatcher As New DialogWatcher
+            Assert.StartsWith("Process Completed Successfully", Process(m_Wizard, m_File, False, -1).Last())
+            Assert.Empty(oWatcher.Messages)
+        End Using
+        Assert.Equal({"B1R1|2", "B1U1|3", "B1D1|2", "B2Q1|3", "B3R1|2", "B3U1|3", "B3D1|2"}, Query(m_Database, "SELECT Name, NumberOfPins FROM Components"))
     End Sub
 
 End Class

@@ -116,7 +116,7 @@ Partial Friend Class SOLRAZOFile
         T = Nothing
         FSO = Nothing
 
-        Exit Function
+        Return Result
 
 
 ErrorHandler:

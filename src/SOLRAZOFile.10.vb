@@ -140,7 +140,7 @@ Partial Friend Class SOLRAZOFile
                             ' must have at least one pin. Only a TOP or BOTTOM result leads to
                             ' database records; Both, None and anything else are logged as NOT
                             ' CREATED NO SIDE.
-                            Select Case SideToProbe(BoardTypes(iType).Components.Item(j).Side, BoardTypes(iType).Components.Item(j).Pins.Item(1).Side, BoardTypes(iType).Components.Item(iComp).Pins.Item(1).Technology)
+                            Select Case SideToProbe(BoardTypes(iType).Components.Item(j).Side, BoardTypes(iType).Components.Item(j).Pins.Item(1).Side, BoardTypes(iType).Components.Item(j).Pins.Item(1).Technology)
                                 Case BoardSides.SOLRAZOTop
                                     sSide = "TOP"
                                     'Create a top scan sequence
@@ -191,7 +191,7 @@ Partial Friend Class SOLRAZOFile
                                     ' last argument; the single-board branch passes
                                     ' ExportBoardNumber + 1 and False. sComponentType is handed on
                                     ' to CreateComponentPins right after.
-                                    If CreateComponent(iBoard, sSeq, sSequenceName, BoardTypes(iType).Components.Item(iComp), oTextStreamTop, oTextStreamBottom, sTopSequenceID, sBottomSequenceID, sSide, sComponentType, True) Then
+                                    If CreateComponent(iBoard, sSeq, sSequenceName, BoardTypes(iType).Components.Item(j), oTextStreamTop, oTextStreamBottom, sTopSequenceID, sBottomSequenceID, sSide, sComponentType, True) Then
                                         ' Messages in this branch prefix the component with B and
                                         ' the board index. For example, board 2 with RefDes U1 is
                                         ' shown as B2U1.
@@ -243,7 +243,7 @@ Partial Friend Class SOLRAZOFile
                         End If
 
                         ' Same side decision as above; only TOP and BOTTOM lead to records.
-                        Select Case SideToProbe(BoardTypes(iType).Components.Item(j).Side, BoardTypes(iType).Components.Item(j).Pins.Item(1).Side, BoardTypes(iType).Components.Item(iComp).Pins.Item(1).Technology)
+                        Select Case SideToProbe(BoardTypes(iType).Components.Item(j).Side, BoardTypes(iType).Components.Item(j).Pins.Item(1).Side, BoardTypes(iType).Components.Item(j).Pins.Item(1).Technology)
                             Case BoardSides.SOLRAZOTop
                                 sSide = "TOP"
                                 'Create a top scan sequence
@@ -519,13 +519,17 @@ Partial Friend Class SOLRAZOFile
                                     'DD1MC-11836 create a net
                                     ReDim Preserve NetListIdVariant(NetListIdVariant.Length)   'DD1MC-11690
 
-                                    CreateNetComponent(iBoard, oNet, oTextStreamTop, oTextStreamBottom, sTopSequenceID, sBottomSequenceID, "BOTTOM", sTEMP_Net_ID, True)
+                                    If CreateNetComponent(iBoard, oNet, oTextStreamTop, oTextStreamBottom, sTopSequenceID, sBottomSequenceID, "BOTTOM", sTEMP_Net_ID, True) = True Then
 
-                                    OutputStatus("Created " & Boards(iBoard).RefDes & " B" & iBoard & oNet.NetName & " Net in BOTTOM Sequence", ResultsObject, , oTextStreamBottom)
+                                        OutputStatus("Created " & Boards(iBoard).RefDes & " B" & iBoard & oNet.NetName & " Net in BOTTOM Sequence", ResultsObject, , oTextStreamBottom)
 
-                                    NetListIdVariant(NetListIdVariant.Length - 1).sId = sTEMP_Net_ID
-                                    NetListIdVariant(NetListIdVariant.Length - 1).sNetName = oNet.NetName
-                                    NetListIdVariant(NetListIdVariant.Length - 1).iNumberOfPins = 0
+                                        NetListIdVariant(NetListIdVariant.Length - 1).sId = sTEMP_Net_ID
+                                        NetListIdVariant(NetListIdVariant.Length - 1).sNetName = oNet.NetName
+                                        NetListIdVariant(NetListIdVariant.Length - 1).iNumberOfPins = 0
+                                    Else
+                                        OutputStatus("ERROR Creating " & oNet.NetName, ResultsObject, , oTextStreamBottom)
+                                        bScanFile = False
+                                    End If
 
                                 End If
                                 ' i is this net's slot: where the search found it, or the slot just added.
@@ -709,8 +713,12 @@ Partial Friend Class SOLRAZOFile
                                     'We need to create the net in the board
                                     ReDim Preserve NetListIdVariant(NetListIdVariant.Length) 'DD1MC-11690
 
-                                    CreateNetComponent(-1, oNet, oTextStreamTop, oTextStreamBottom, sTopSequenceID, sBottomSequenceID, "BOTTOM", sTEMP_Net_ID, False)
-                                    OutputStatus("Created " & oNet.NetName & " Net in BOTTOM Sequence", ResultsObject, , oTextStreamBottom)
+                                    If CreateNetComponent(-1, oNet, oTextStreamTop, oTextStreamBottom, sTopSequenceID, sBottomSequenceID, "BOTTOM", sTEMP_Net_ID, False) = True Then
+                                        OutputStatus("Created " & oNet.NetName & " Net in BOTTOM Sequence", ResultsObject, , oTextStreamBottom)
+                                    Else
+                                        OutputStatus("ERROR Creating " & oNet.NetName, ResultsObject, , oTextStreamBottom)
+                                        bScanFile = False
+                                    End If
                                     ' For a new name, i is pointed at the slot just added, so both
                                     ' the new-name and repeat-name cases leave i on the current
                                     ' net's entry.

@@ -138,7 +138,7 @@ Partial Friend Class SOLRAZOFile
                             End If
 
                             'Find side to probe to
-                            Select Case SideToProbe(BoardTypes.Item(BoardTypeID).Components.Item(CompID).Side, BoardTypes.Item(BoardTypeID).Components.Item(CompID).Pins.Item(1).Side, BoardTypes.Item(BoardTypeID).Components.Item(OptID).Pins.Item(1).Technology)
+                            Select Case SideToProbe(BoardTypes.Item(BoardTypeID).Components.Item(CompID).Side, BoardTypes.Item(BoardTypeID).Components.Item(CompID).Pins.Item(1).Side, BoardTypes.Item(BoardTypeID).Components.Item(CompID).Pins.Item(1).Technology)
                                 Case BoardSides.SOLRAZOTop
                                     sSeq = "TOP"
                                     ' The top sequence is created lazily, on the first component
@@ -231,10 +231,10 @@ Partial Friend Class SOLRAZOFile
                         End If
 
                         'TEST
-                        logTop.WriteLine(BoardTypes.Item(BoardTypeID).Components.Item(CompID).Side & "   " & BoardTypes.Item(BoardTypeID).Components.Item(CompID).Pins.Item(1).Side & "    " & BoardTypes.Item(BoardTypeID).Components.Item(OptID).Pins.Item(1).Technology)
+                        logTop.WriteLine(BoardTypes.Item(BoardTypeID).Components.Item(CompID).Side & "   " & BoardTypes.Item(BoardTypeID).Components.Item(CompID).Pins.Item(1).Side & "    " & BoardTypes.Item(BoardTypeID).Components.Item(CompID).Pins.Item(1).Technology)
 
                         'Find side to probe to
-                        Select Case SideToProbe(BoardTypes.Item(BoardTypeID).Components.Item(CompID).Side, BoardTypes.Item(BoardTypeID).Components.Item(CompID).Pins.Item(1).Side, BoardTypes.Item(BoardTypeID).Components.Item(OptID).Pins.Item(1).Technology)
+                        Select Case SideToProbe(BoardTypes.Item(BoardTypeID).Components.Item(CompID).Side, BoardTypes.Item(BoardTypeID).Components.Item(CompID).Pins.Item(1).Side, BoardTypes.Item(BoardTypeID).Components.Item(CompID).Pins.Item(1).Technology)
                             Case BoardSides.SOLRAZOTop
                                 sSeq = "TOP"
                                 If bTopDone = False Then
@@ -399,7 +399,7 @@ Partial Friend Class SOLRAZOFile
                                 ReDim Preserve NetNameIDs(NetNameIDs.Length)
                                 CreateNetComponent(-1, TopNets.Item(OptID), logTop, logBot, sTopSeqID, sBotSeqID, "TOP", sEvent)
 
-                                Me.ResultsObject.Items.Add("Created " & Boards.Item(BoardID).RefDes & " B" & BoardID & TopNets.Item(OptID).NetName & " Net in TOP Sequence")
+                                Me.ResultsObject.Items.Add("Created " & TopNets.Item(OptID).NetName & " Net in TOP Sequence")
                                 Me.ResultsObject.SelectedIndex = (Me.ResultsObject.Items.Count - 1)
                                 Me.ResultsObject.Refresh()
 
@@ -468,7 +468,7 @@ Partial Friend Class SOLRAZOFile
                                 ReDim Preserve NetNameIDs(NetNameIDs.Length)
                                 CreateNetComponent(-1, BottomNets.Item(OptID), logTop, logBot, sTopSeqID, sBotSeqID, "BOTTOM", sEvent)
 
-                                Me.ResultsObject.Items.Add("Created " & Boards.Item(BoardID).RefDes & " B" & BoardID & BottomNets.Item(OptID).NetName & " Net in BOTTOM Sequence")
+                                Me.ResultsObject.Items.Add("Created " & BottomNets.Item(OptID).NetName & " Net in BOTTOM Sequence")
                                 Me.ResultsObject.SelectedIndex = (Me.ResultsObject.Items.Count - 1)
                                 Me.ResultsObject.Refresh()
 

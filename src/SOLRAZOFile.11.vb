@@ -103,9 +103,12 @@ Partial Friend Class SOLRAZOFile
     ''' Case-insensitive decision table keyed on component side, then pin side, then pin technology.
     ''' Example: a TOP component with a THRU pin on BOTTOM gives SOLRAZOBottom, while an SMD pin there
     ''' gives SOLRAZONone. BURIED always gives SOLRAZONone, and a BOTH component gives SOLRAZOBoth only when the
-    ''' pin side is empty. The ByRef arguments are read but never changed.
+    ''' pin side is empty. Anything not listed gives SOLRAZONone. The ByRef arguments are read but
+    ''' never changed.
     ''' </summary>
     Public Function SideToProbe(ByRef sComponentSide As String, ByRef sPinSide As String, ByRef sPinTechnology As String) As BoardSides
+
+        SideToProbe = SOLRAZOFile.BoardSides.SOLRAZONone
 
         Select Case UCase(sComponentSide)
             Case "TOP"

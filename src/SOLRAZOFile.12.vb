@@ -88,7 +88,9 @@ Partial Friend Class SOLRAZOFile
     Public Function SideToProbe(ByRef sComponentSide As String, ByRef sPinSide As String, ByRef sPinTechnology As String) As BoardSides
 
         ' All three inputs go through UCase, so case does not matter. For example, component
-        ' "top", pin side "Both" and technology "thru" gives SOLRAZOBottom.
+        ' "top", pin side "Both" and technology "thru" gives SOLRAZOBottom. Anything not listed
+        ' gives SOLRAZONone.
+        SideToProbe = SOLRAZOFile.BoardSides.SOLRAZONone
         Select Case UCase(sComponentSide)
             Case "TOP"
                 Select Case UCase(sPinSide)
@@ -214,6 +216,8 @@ Partial Friend Class SOLRAZOFile
                 ' spacing. With a spacing of 0.1, a gap of 0.05 in X and 0.2 in Y is accepted.
                 If Not (Math.Abs(nCommonNet.XLocation - nCurrentNet.XLocation) < gMinimumSpacing And Math.Abs(nCommonNet.YLocation - nCurrentNet.YLocation) < gMinimumSpacing) Then
                     Exit For
+                Else
+                    nCommonNet = Nothing
                 End If
             End If
         Next

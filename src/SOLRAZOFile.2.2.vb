@@ -507,6 +507,8 @@ ErrorHandler:
                 ' This test fails when no board type matched, so that board is passed over without
                 ' sequencing.
                 If lngBoardIndex <= Me.BoardTypes.Count Then
+                    lngTopSideComponentCount = 0
+                    lngBottomSideComponentCount = 0
                     For lngComponentLoop = 1 To Me.BoardTypes(lngBoardIndex).Components.Count
                         ' The side to probe comes from SideToProbe, using the component's side and
                         ' the side and technology of its first pin. Components that resolve to
@@ -529,11 +531,13 @@ ErrorHandler:
                         ' scan always replaces it.
                         sngClosestDistance = 9999999
                         sngOriginClosestDistance = 9999999
+                        lngClosePoint = 0
                         For lngComponentLoop = 1 To Me.BoardTypes(lngBoardIndex).Components.Count
                             ' A sequence of 0 marks a component not yet placed in the order. A
                             ' component with any nonzero value is never picked, including values
                             ' set before this call.
                             If Me.BoardTypes(lngBoardIndex).Components.Item(lngComponentLoop).OptomizeSequence = 0 Then
+                                strODBSide = ""
                                 Select Case Me.SideToProbe(Me.BoardTypes(lngBoardIndex).Components.Item(lngComponentLoop).Side, Me.BoardTypes(lngBoardIndex).Components.Item(lngComponentLoop).Pins.Item(1).Side, Me.BoardTypes(lngBoardIndex).Components.Item(lngComponentLoop).Pins.Item(1).Technology)
                                     Case BoardSides.SOLRAZOTop
                                         strODBSide = "TOP"
@@ -576,7 +580,7 @@ ErrorHandler:
                         Next lngComponentLoop
                         ' The chosen component gets the current pass number, so top-side
                         ' components receive 1 through the top-side count.
-                        Me.BoardTypes(lngBoardIndex).Components.Item(lngClosePoint).OptomizeSequence = lngTotalPoints
+                        If lngClosePoint > 0 Then Me.BoardTypes(lngBoardIndex).Components.Item(lngClosePoint).OptomizeSequence = lngTotalPoints
                     Next lngTotalPoints
                     ' The bottom-side walk starts again from the origin, not from the last
                     ' top-side point.
@@ -587,8 +591,10 @@ ErrorHandler:
                         ' in a scan always replaces it.
                         sngClosestDistance = 9999999
                         sngOriginClosestDistance = 9999999
+                        lngClosePoint = 0
                         For lngComponentLoop = 1 To Me.BoardTypes(lngBoardIndex).Components.Count
                             If Me.BoardTypes(lngBoardIndex).Components.Item(lngComponentLoop).OptomizeSequence = 0 Then
+                                strODBSide = ""
                                 Select Case Me.SideToProbe(Me.BoardTypes(lngBoardIndex).Components.Item(lngComponentLoop).Side, Me.BoardTypes(lngBoardIndex).Components.Item(lngComponentLoop).Pins.Item(1).Side, Me.BoardTypes(lngBoardIndex).Components.Item(lngComponentLoop).Pins.Item(1).Technology)
                                     Case BoardSides.SOLRAZOTop
                                         strODBSide = "TOP"
@@ -623,7 +629,7 @@ ErrorHandler:
                         Next lngComponentLoop
                         ' Bottom-side numbers continue after the top side. With 3 top and 2 bottom
                         ' components, the top side gets 1 to 3 and the bottom side gets 4 and 5.
-                        Me.BoardTypes(lngBoardIndex).Components.Item(lngClosePoint).OptomizeSequence = lngTopSideComponentCount + lngTotalPoints
+                        If lngClosePoint > 0 Then Me.BoardTypes(lngBoardIndex).Components.Item(lngClosePoint).OptomizeSequence = lngTopSideComponentCount + lngTotalPoints
                     Next lngTotalPoints
                 End If
             Next lngBoardLoop
@@ -651,8 +657,10 @@ ErrorHandler:
                 For lngTotalPoints = 1 To lngTopSideComponentCount
                     sngClosestDistance = 9999999
                     sngOriginClosestDistance = 9999999
+                    lngClosePoint = 0
                     For lngComponentLoop = 1 To Me.BoardTypes(lngBoardIndex).Components.Count
                         If Me.BoardTypes(lngBoardIndex).Components.Item(lngComponentLoop).OptomizeSequence = 0 Then
+                            strODBSide = ""
                             Select Case Me.SideToProbe(Me.BoardTypes(lngBoardIndex).Components.Item(lngComponentLoop).Side, Me.BoardTypes(lngBoardIndex).Components.Item(lngComponentLoop).Pins.Item(1).Side, Me.BoardTypes(lngBoardIndex).Components.Item(lngComponentLoop).Pins.Item(1).Technology)
                                 Case BoardSides.SOLRAZOTop
                                     strODBSide = "TOP"
@@ -685,7 +693,7 @@ ErrorHandler:
                     Next lngComponentLoop
                     ' Top-side components of the selected board receive 1 through the top-side
                     ' count.
-                    Me.BoardTypes(lngBoardIndex).Components.Item(lngClosePoint).OptomizeSequence = lngTotalPoints
+                    If lngClosePoint > 0 Then Me.BoardTypes(lngBoardIndex).Components.Item(lngClosePoint).OptomizeSequence = lngTotalPoints
                 Next lngTotalPoints
                 ' The bottom-side walk starts again from the origin.
                 sngLastXLoc = 0
@@ -693,8 +701,10 @@ ErrorHandler:
                 For lngTotalPoints = 1 To lngBottomSideComponentCount
                     sngClosestDistance = 9999999
                     sngOriginClosestDistance = 9999999
+                    lngClosePoint = 0
                     For lngComponentLoop = 1 To Me.BoardTypes(lngBoardIndex).Components.Count
                         If Me.BoardTypes(lngBoardIndex).Components.Item(lngComponentLoop).OptomizeSequence = 0 Then
+                            strODBSide = ""
                             Select Case Me.SideToProbe(Me.BoardTypes(lngBoardIndex).Components.Item(lngComponentLoop).Side, Me.BoardTypes(lngBoardIndex).Components.Item(lngComponentLoop).Pins.Item(1).Side, Me.BoardTypes(lngBoardIndex).Components.Item(lngComponentLoop).Pins.Item(1).Technology)
                                 Case BoardSides.SOLRAZOTop
                                     strODBSide = "TOP"
@@ -727,7 +737,7 @@ ErrorHandler:
                     Next lngComponentLoop
                     ' Bottom-side numbers continue after the top-side count, as in the all-boards
                     ' branch.
-                    Me.BoardTypes(lngBoardIndex).Components.Item(lngClosePoint).OptomizeSequence = lngTopSideComponentCount + lngTotalPoints
+                    If lngClosePoint > 0 Then Me.BoardTypes(lngBoardIndex).Components.Item(lngClosePoint).OptomizeSequence = lngTopSideComponentCount + lngTotalPoints
                 Next lngTotalPoints
             End If
         End If

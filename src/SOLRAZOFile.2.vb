@@ -745,8 +745,8 @@ ErrHandler:
         Dim dblB As Double
         Dim lPreviousXLoc As Double
         Dim lPreviousYLoc As Double
-        ' sSide is set only when SideToProbe returns top or bottom. For an SOLRAZOBoth result it keeps
-        ' the value it had from the previous component.
+        ' sSide is cleared before each SideToProbe call and set only when it returns top or bottom,
+        ' so an SOLRAZOBoth or SOLRAZONone component competes on neither side.
         Dim sSide As String = ""
         Dim dblCurrentXLoc As Double
         Dim dblCurrentYLoc As Double
@@ -778,6 +778,8 @@ ErrHandler:
                 ' This guard skips boards whose type was not found, so BoardTypes.ITEM is never
                 ' indexed past its end.
                 If I_BoardType <= BoardTypes.Count Then
+                    iTopCount = 0
+                    iBottomCount = 0
                     ' The counting pass decides how many top and bottom selection passes will run.
                     ' SOLRAZOBoth results are counted on neither side, so those components are never
                     ' given a sequence.
@@ -800,6 +802,7 @@ ErrHandler:
                     For iTopLoop = 1 To iTopCount
                         ' The value 9999999 acts as the starting best for A and B. The first
                         ' candidate whose B is below it becomes the current choice.
+                        I_Comp2 = 0
                         dblASquared = 9999999
                         dblBSquared = 9999999
                         'run through the comp list
@@ -807,6 +810,7 @@ ErrHandler:
                             'if the component hasn't been optomized yet
                             If BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).OptomizeSequence = 0 Then
                                 'Must be a top component
+                                sSide = ""
                                 Select Case SideToProbe(BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Side, BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Pins.ITEM(1).Side, BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Pins.ITEM(1).Technology)
                                     ' The component's side, pin 1's side and pin 1's technology
                                     ' together choose the side to probe. This is the same
@@ -863,7 +867,7 @@ ErrHandler:
                             End If
                         Next I_Comp
                         'assign a sequence in the optomize list
-                        BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp2).OptomizeSequence = iTopLoop
+                        If I_Comp2 > 0 Then BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp2).OptomizeSequence = iTopLoop
                     Next iTopLoop
                     ' Resetting to the origin keeps the bottom ordering from starting at the last
                     ' top component's position.
@@ -874,6 +878,7 @@ ErrHandler:
                     For iBottomLoop = 1 To iBottomCount
                         ' The best values are reset so that candidates from the previous pass
                         ' cannot carry over into this one.
+                        I_Comp2 = 0
                         dblASquared = 9999999
                         dblBSquared = 9999999
                         ' Each bottom pass rescans the whole component list, so the work grows
@@ -884,6 +889,7 @@ ErrHandler:
                             If BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).OptomizeSequence = 0 Then
                                 ' The side is evaluated again here rather than being kept from the
                                 ' counting pass.
+                                sSide = ""
                                 Select Case SideToProbe(BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Side, BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Pins.ITEM(1).Side, BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Pins.ITEM(1).Technology)
                                     Case SOLRAZOFile.BoardSides.SOLRAZOTop
                                         sSide = "TOP"
@@ -929,7 +935,7 @@ ErrHandler:
                         ' Bottom numbers continue after the top ones. For example, with iTopCount
                         ' 4 and iBottomCount 2, top components get 1 to 4 and bottom components
                         ' get 5 and 6.
-                        BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp2).OptomizeSequence = iTopCount + iBottomLoop
+                        If I_Comp2 > 0 Then BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp2).OptomizeSequence = iTopCount + iBottomLoop
                     Next iBottomLoop
                 End If
             Next I_Board
@@ -961,12 +967,14 @@ ErrHandler:
                 ' One pass runs for each top component counted, and each pass assigns exactly one
                 ' sequence number, from 1 up to iTopCount.
                 For iTopLoop = 1 To iTopCount
+                    I_Comp2 = 0
                     dblASquared = 9999999
                     dblBSquared = 9999999
                     For I_Comp = 1 To BoardTypes.ITEM(I_BoardType).Components.Count
                         ' A sequence of 0 marks a component that is still unordered; every other
                         ' value takes it out of the search.
                         If BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).OptomizeSequence = 0 Then
+                            sSide = ""
                             Select Case SideToProbe(BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Side, BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Pins.ITEM(1).Side, BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Pins.ITEM(1).Technology)
                                 Case SOLRAZOFile.BoardSides.SOLRAZOTop
                                     sSide = "TOP"
@@ -1009,19 +1017,21 @@ ErrHandler:
                     Next I_Comp
                     ' The chosen component's sequence number is the number of the pass that picked
                     ' it.
-                    BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp2).OptomizeSequence = iTopLoop
+                    If I_Comp2 > 0 Then BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp2).OptomizeSequence = iTopLoop
                 Next iTopLoop
                 ' The origin is again the reference point for the bottom side.
                 lPreviousXLoc = 0
                 lPreviousYLoc = 0 'reset
                 ' One pass runs for each bottom component counted.
                 For iBottomLoop = 1 To iBottomCount
+                    I_Comp2 = 0
                     dblASquared = 9999999
                     dblBSquared = 9999999
                     For I_Comp = 1 To BoardTypes.ITEM(I_BoardType).Components.Count
                         ' Top components numbered above are already nonzero, so only bottom
                         ' candidates that are still unordered remain.
                         If BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).OptomizeSequence = 0 Then
+                            sSide = ""
                             Select Case SideToProbe(BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Side, BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Pins.ITEM(1).Side, BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Pins.ITEM(1).Technology)
                                 Case SOLRAZOFile.BoardSides.SOLRAZOTop
                                     sSide = "TOP"
@@ -1061,7 +1071,7 @@ ErrHandler:
                     Next I_Comp
                     ' The offset by iTopCount keeps bottom sequence numbers from repeating top
                     ' ones.
-                    BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp2).OptomizeSequence = iTopCount + iBottomLoop
+                    If I_Comp2 > 0 Then BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp2).OptomizeSequence = iTopCount + iBottomLoop
                 Next iBottomLoop
             End If
         End If

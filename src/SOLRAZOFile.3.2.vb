@@ -244,14 +244,14 @@ ErrorHandler:
                 vFields(24) = 0 'Align1Y
                 vFields(25) = 0  'Align1 CCW(-360/360)
                 'Align 2X
-                dTempXLoc = ExportBottomAlign2Y
+                dTempXLoc = ExportBottomAlign2X
                 sTempUOM = UnitOfMeasure
                 bTempBoolean = False
                 ' NumberOfColumnInPin is 26, so Align 2X is written at index 26 on both sides.
                 ' Changing that constant moves this field.
                 vFields(NumberOfColumnInPin) = ConvertXPosition(dTempXLoc, sTempUOM, bTempBoolean, PanelSizeX)
                 UnitOfMeasure = sTempUOM
-                ExportBottomAlign2Y = dTempXLoc
+                ExportBottomAlign2X = dTempXLoc
                 'Align 2Y
                 dTempYLoc = ExportBottomAlign2Y
                 sTempUOM = UnitOfMeasure

@@ -195,16 +195,15 @@ Err:
                 ' instead of throwing. Column 19 takes option 10 and column 20 takes option 9.
                 vValue(19) = CInt(Val(sOptions(10)))
                 vValue(20) = CInt(Val(sOptions(9)))
-                ' Both branches make identical unmirrored conversions for components, unlike the
-                ' net builders, which pass mirror True for the bottom side. Boards(iBoardNumber)
-                ' must exist, or the lookup throws.
+                ' Bottom components pass mirror True, as their pins and the net builders do.
+                ' Boards(iBoardNumber) must exist, or the lookup throws.
                 If sSide = "TOP" Then
                     vValue(21) = ConvertXPosition(GetStringValue(cComponent.XLoc), Me.UnitOfMeasure, False, Me.PanelSizeX, Me.Boards(iBoardNumber).XLocation, Me.Boards(iBoardNumber).YLocation, Me.Boards(iBoardNumber).Rotation)
                     vValue(22) = ConvertYPosition(GetStringValue(cComponent.YLoc), Me.UnitOfMeasure, Me.PanelSizeY, Me.Boards(iBoardNumber).XLocation, Me.Boards(iBoardNumber).YLocation, Me.Boards(iBoardNumber).Rotation)
                     vValue(23) = 0
                 Else
                     ' Modify to correct problems created by the board Offset when importing panels and fixture information
-                    vValue(21) = ConvertXPosition(GetStringValue(cComponent.XLoc), Me.UnitOfMeasure, False, Me.PanelSizeX, Me.Boards(iBoardNumber).XLocation, Me.Boards(iBoardNumber).YLocation, Me.Boards(iBoardNumber).Rotation)
+                    vValue(21) = ConvertXPosition(GetStringValue(cComponent.XLoc), Me.UnitOfMeasure, True, Me.PanelSizeX, Me.Boards(iBoardNumber).XLocation, Me.Boards(iBoardNumber).YLocation, Me.Boards(iBoardNumber).Rotation)
                     vValue(22) = ConvertYPosition(GetStringValue(cComponent.YLoc), Me.UnitOfMeasure, Me.PanelSizeY, Me.Boards(iBoardNumber).XLocation, Me.Boards(iBoardNumber).YLocation, Me.Boards(iBoardNumber).Rotation)
                     vValue(23) = 0
                 End If

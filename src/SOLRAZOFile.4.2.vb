@@ -371,131 +371,131 @@ ErrFailed:
             Case 0  ' Probe->Test->Pin->Via
                 If ExportProbes Then
                     If Not CreateProbeNets(iBoardNumber, btBoardType.Probes, sFirstSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
                 If ExportTestPoints Then
                     If Not CreateTestpointNets(iBoardNumber, btBoardType.TestPoints, sFirstSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
                 If ExportPins Then
                     If Not CreatePinNets(iBoardNumber, btBoardType.Components, sFirstSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
                 If ExportVias Then
                     If Not CreateViaNets(iBoardNumber, btBoardType.Vias, sFirstSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
                 If ExportProbes Then
                     If Not CreateProbeNets(iBoardNumber, btBoardType.Probes, sLastSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
                 If ExportTestPoints Then
                     If Not CreateTestpointNets(iBoardNumber, btBoardType.TestPoints, sLastSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
                 If ExportPins Then
                     If Not CreatePinNets(iBoardNumber, btBoardType.Components, sLastSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
                 If ExportVias Then
                     If Not CreateViaNets(iBoardNumber, btBoardType.Vias, sLastSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
 
             Case 1  ' Probe->Test->Via->Pin
                 If ExportProbes Then
                     If Not CreateProbeNets(iBoardNumber, btBoardType.Probes, sFirstSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
 
                 If ExportTestPoints Then
                     If Not CreateTestpointNets(iBoardNumber, btBoardType.TestPoints, sFirstSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
                 If ExportVias Then
                     If Not CreateViaNets(iBoardNumber, btBoardType.Vias, sFirstSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
                 If ExportPins Then
                     If Not CreatePinNets(iBoardNumber, btBoardType.Components, sFirstSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
 
                 If ExportProbes Then
                     If Not CreateProbeNets(iBoardNumber, btBoardType.Probes, sLastSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
                 If ExportTestPoints Then
                     If Not CreateTestpointNets(iBoardNumber, btBoardType.TestPoints, sLastSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
                 If ExportVias Then
                     If Not CreateViaNets(iBoardNumber, btBoardType.Vias, sLastSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
 
                 If ExportPins Then
                     If Not CreatePinNets(iBoardNumber, btBoardType.Components, sLastSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
 
             Case 2 ' Test->Probe->Pin->Via
                 If ExportTestPoints Then
                     If Not CreateTestpointNets(iBoardNumber, btBoardType.TestPoints, sFirstSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
                 If ExportProbes Then
                     If Not CreateProbeNets(iBoardNumber, btBoardType.Probes, sFirstSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
                 If ExportPins Then
                     If Not CreatePinNets(iBoardNumber, btBoardType.Components, sFirstSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
 
                 If ExportVias Then
                     If Not CreateViaNets(iBoardNumber, btBoardType.Vias, sFirstSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
                 If ExportTestPoints Then
                     If Not CreateTestpointNets(iBoardNumber, btBoardType.TestPoints, sLastSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
                 If ExportProbes Then
                     If Not CreateProbeNets(iBoardNumber, btBoardType.Probes, sLastSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
                 If ExportPins Then
                     If Not CreatePinNets(iBoardNumber, btBoardType.Components, sLastSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
 
                 If ExportVias Then
                     If Not CreateViaNets(iBoardNumber, btBoardType.Vias, sLastSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
 
@@ -503,44 +503,44 @@ ErrFailed:
                 ' Pin->Via->Probe->Test
                 If ExportPins Then
                     If Not CreatePinNets(iBoardNumber, btBoardType.Components, sFirstSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
                 If ExportVias Then
                     If Not CreateViaNets(iBoardNumber, btBoardType.Vias, sFirstSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
 
                 If ExportProbes Then
                     If Not CreateProbeNets(iBoardNumber, btBoardType.Probes, sFirstSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
                 If ExportTestPoints Then
                     If Not CreateTestpointNets(iBoardNumber, btBoardType.TestPoints, sFirstSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
                 If ExportPins Then
                     If Not CreatePinNets(iBoardNumber, btBoardType.Components, sLastSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
                 If ExportVias Then
                     If Not CreateViaNets(iBoardNumber, btBoardType.Vias, sLastSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
 
                 If ExportProbes Then
                     If Not CreateProbeNets(iBoardNumber, btBoardType.Probes, sLastSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
                 If ExportTestPoints Then
                     If Not CreateTestpointNets(iBoardNumber, btBoardType.TestPoints, sLastSide) Then
-                        Exit Function
+                        Return False
                     End If
                 End If
         End Select

@@ -288,7 +288,7 @@ Partial Friend Class SOLRAZOFile
                 End If
 
             Case "54"
-                lResistance = 10
+                lResistance = 54
                 'If verifying WinBatch, display appropriate resistance value
                 If sMode = "M" Then
                     sResistance = ".054"

@@ -13,8 +13,7 @@ Partial Friend Class SOLRAZOFile
     Dim mvarNetNodeLimit As Integer = 2048
 
     ''' <summary>
-    ''' Returns True unless a runtime error jumps to errout. Faulty lines only change the closing
-    ''' message in ResultsObject, not the return value.
+    ''' Returns False when a line fails to prescan or a runtime error jumps to errout.
     ''' </summary>
     Public Function PreScanFile() As Boolean
         ' Any error, including a failed file open or a failure inside the loop, goes straight to
@@ -143,7 +142,7 @@ Partial Friend Class SOLRAZOFile
             objFileOpen = Nothing
             objFileSystemObj = Nothing
         End With
-        Exit Function
+        Return blnErr
 ' The error path shows one message for the whole prescan and returns False. Counts and list
 ' entries made before the error stay as they were.
 errout:
