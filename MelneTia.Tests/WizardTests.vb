@@ -168,6 +168,19 @@ Public Class WizardTests
     End Sub
 
     <Fact>
+    Public Sub Process_ComponentTest_ASequenceTheDatabaseRefusesIsAnError()
+        Query(m_Database, "CREATE TRIGGER Refuse BEFORE INSERT ON Sequences WHEN NEW.Name = 'BOTTOM' BEGIN SELECT RAISE(ABORT, 'refused'); END")
+        m_Wizard = OpenWizard(m_Database)
+        Dim oList As List(Of String)
+        Using oWatcher As New DialogWatcher
+            oList = Process(m_Wizard, m_File, False, 1)
+        End Using
+        Assert.Contains(oList, Function(s) s.StartsWith("ERROR Creating Bottom Sequence"))
+        Assert.StartsWith("Process Completed ** WITH ERRORS **", oList.Last())
+        Assert.Equal({"TOP"}, Query(m_Database, "SELECT Name FROM Sequences"))
+    End Sub
+
+    <Fact>
     Public Sub Process_NetTestWithACommonNet_WritesTheChosenBoardsNetsWithTheSecondProbe()
         m_Wizard = OpenWizard(m_Database)
         Dim oList As List(Of String)

@@ -139,6 +139,9 @@ Public Class WorkstationDB
                 reader.Close()
 
                 ' *** Edit the first row of the Board table
+                If m_DataSet.Tables("Board").Rows.Count = 0 Then
+                    Return False
+                End If
                 Dim BoardRow As DataRow = m_DataSet.Tables("Board").Rows(0)
                 If BoardRow Is Nothing Then
                     Return False
@@ -359,6 +362,9 @@ Public Class WorkstationDB
         Catch exception As Exception
             MsgBox(exception.Message + ControlChars.NewLine + exception.StackTrace, MsgBoxStyle.Critical, "Open Database")
             Return ""
+        Finally
+            If SettingRegistryKey IsNot Nothing Then SettingRegistryKey.Close()
+            If MainRegistryKey IsNot Nothing Then MainRegistryKey.Close()
         End Try
 
     End Function
@@ -386,6 +392,9 @@ Public Class WorkstationDB
 
         Catch exception As Exception
             MsgBox(exception.Message + ControlChars.NewLine + exception.StackTrace, MsgBoxStyle.Critical, "Open Database")
+        Finally
+            If SettingRegistryKey IsNot Nothing Then SettingRegistryKey.Close()
+            If MainRegistryKey IsNot Nothing Then MainRegistryKey.Close()
         End Try
 
     End Sub
@@ -567,6 +576,9 @@ Public Class WorkstationDB
         Catch exception As Exception
             MsgBox(exception.Message + ControlChars.NewLine + exception.StackTrace, MsgBoxStyle.Critical, "Open Database")
             Return ""
+        Finally
+            If SettingRegistryKey IsNot Nothing Then SettingRegistryKey.Close()
+            If MainRegistryKey IsNot Nothing Then MainRegistryKey.Close()
         End Try
 
     End Function

@@ -264,10 +264,10 @@ Public Class WorkstationDB
         Dim mySQL As String
         Try
             m_LastDatabaseError = m_Database.AddRecord("Sequences", "SeqId", v, iNewId)
+            ' A failed insert is returned as it is, without the reload.
+            If m_LastDatabaseError <> HWVDBDatabase.HWDatabase.enumErrorCode.Success Then Return m_LastDatabaseError
             mySQL = "select * from Sequences"
             m_SequenceDataTable = New DataTable("Sequences")
-            ' The reload overwrites the AddRecord status, so the value returned is the status of
-            ' this SELECT.
             m_LastDatabaseError = m_Database.ExecuteQuery(mySQL, m_SequenceDataTable)
             If m_LastDatabaseError = HWVDBDatabase.HWDatabase.enumErrorCode.Success Then
                 m_SequenceDataView = New DataView(m_SequenceDataTable)
@@ -399,6 +399,9 @@ Public Class WorkstationDB
             Return myReturn
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & m_DatabaseName & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, m_TableName & " - Get Registry Settings")
+        Finally
+            If mySettings IsNot Nothing Then mySettings.Close()
+            If TorlaRioSubKey IsNot Nothing Then TorlaRioSubKey.Close()
         End Try
         Return ""
     End Function
@@ -431,6 +434,9 @@ Public Class WorkstationDB
             mySettings.SetValue(sName, sValue)
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & m_DatabaseName & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, m_TableName & " - Set Registry Settings")
+        Finally
+            If mySettings IsNot Nothing Then mySettings.Close()
+            If TorlaRioSubKey IsNot Nothing Then TorlaRioSubKey.Close()
         End Try
     End Sub
 
@@ -593,6 +599,9 @@ Public Class WorkstationDB
             Return myReturn
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & m_DatabaseName & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, m_TableName & " - Get CAMCAD Path")
+        Finally
+            If mySettings IsNot Nothing Then mySettings.Close()
+            If LocalMachineSubKey IsNot Nothing Then LocalMachineSubKey.Close()
         End Try
         Return ""
     End Function
