@@ -24,6 +24,9 @@ Public Class ViewEditHelpTests
                 If oViewEdit.RichTextBox1.Text = "" Then Return True
                 sShown = oViewEdit.RichTextBox1.Text
                 oViewEdit.RichTextBox1.Text = sShown.Replace("CADTOOL", sEdit)
+                ' Modified, as typing sets it; then the window is activated again.
+                oViewEdit.RichTextBox1.Modified = True
+                GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oViewEdit, {EventArgs.Empty})
                 oViewEdit.BeginInvoke(New MethodInvoker(AddressOf oViewEdit.Close))
                 Return True
             End Function)

@@ -188,6 +188,7 @@ Public Class WizardTests
             oList = Process(m_Wizard, m_File, True, 1, "GND")
             Assert.Empty(oWatcher.Messages)
         End Using
+        Assert.Equal({"B2", "MAIN"}, {SOLRAZOFileClass.ExportBoardRefDes, SOLRAZOFileClass.ExportBoardType})
         Assert.StartsWith("Process Completed Successfully", oList.Last())
         Assert.Equal({"TOP|Nets|True", "BOTTOM|Nets|True"}, Query(m_Database, "SELECT Name, Type, UseSecondProber FROM Sequences"))
         ' Every node of each net on the preferred side, in the chosen priority, probes first.

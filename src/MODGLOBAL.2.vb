@@ -86,7 +86,7 @@ Public Sub DisplayError(ByRef sTitle As String, ByRef sMessage As String)
 End Sub
 
 ''' <summary>
-''' Returns the text after the last backslash, or the whole string when there is none. For
+''' Returns the text after the last backslash or slash, or the whole string when there is none. For
 ''' "C:\a\b.solrazo", the last "\" is at 5, so this returns Right(s, 10 - 5) = "b.solrazo".
 ''' </summary>
 Public Function GetFileName(ByRef sPath As String) As String
@@ -96,6 +96,7 @@ Public Function GetFileName(ByRef sPath As String) As String
 	
     Dim iToken As Short
     Dim iPosition As Short
+    Dim iForward As Short
 	
 	iPosition = 0
     iToken = InStr(1, sPath, "/")
@@ -103,7 +104,7 @@ Public Function GetFileName(ByRef sPath As String) As String
 		iPosition = iToken + 1
         iToken = InStr(iPosition, sPath, "/")
 	Loop 
-	iToken = iPosition
+	iForward = iPosition
 	
 	iPosition = 0
     iToken = InStr(1, sPath, "\")
@@ -113,7 +114,7 @@ Public Function GetFileName(ByRef sPath As String) As String
 	Loop 
 	iToken = iPosition
 	
-    GetFileName = Right(sPath, Len(sPath) - (iPosition - 1))
+    GetFileName = Right(sPath, Len(sPath) - (System.Math.Max(iPosition, iForward) - 1))
 End Function
 
 ''' <summary>

@@ -9,8 +9,8 @@ Friend Class frmViewEdit
     End Sub
 
     ''' <summary>
-    ''' Activated fires every time the form gains focus, so the file is reloaded from disk each
-    ''' time, replacing the box's current contents.
+    ''' Activated fires every time the form gains focus; the file is reloaded from disk only while
+    ''' the box holds no edits.
     ''' </summary>
     Private Sub frmViewEdit_Activated(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Activated
         'load the rich textbox object
@@ -19,7 +19,7 @@ Friend Class frmViewEdit
 
         ' Tag must hold the file path before the form is shown; with Option Strict Off, the Object
         ' value is passed as the path string.
-        RichTextBox1.LoadFile(Tag, RichTextBoxStreamType.PlainText)
+        If Not RichTextBox1.Modified Then RichTextBox1.LoadFile(Tag, RichTextBoxStreamType.PlainText)
 
         Exit Sub
 

@@ -73,6 +73,9 @@ Partial Friend Class frmWizard
         Dim sPath As String
         Dim iLoop As Short
 
+        ' Only the common net screen sorts lst1; the board screen's index points into Boards.
+        lst1.Sorted = False
+
         Select Case giScreenNumber
             Case SCREEN_STARTUP
                 lblTitle.Visible = True
@@ -315,8 +318,8 @@ Partial Friend Class frmWizard
                 For iLoop = 1 To SOLRAZOFileClass.scNets.Count
                     lst1.Items.Add(SOLRAZOFileClass.scNets.Item(iLoop).ToString)
                 Next
-                ' Setting Sorted after the items are added sorts them by text. The flag stays set
-                ' on lst1 for every later screen that reuses the list.
+                ' Setting Sorted after the items are added sorts them by text. The next screen
+                ' shown turns it off again.
                 lst1.Sorted = True
                 lst1.Refresh()
                 If lst1.Items.Count >= SOLRAZOFileClass.scNets.Count Then
@@ -836,17 +839,17 @@ ErrorHandler:
                     SOLRAZOFileClass.ExportBoardNumber = lst1.SelectedIndex
                     ' Microsoft.VisualBasic.Left and Right are spelled out because inside a Form
                     ' the bare names Left and Right resolve to the form's position properties.
-                    ' Each item is "first<TAB>second" as built on the board screen. The part
-                    ' before the tab goes through GetFileName into ExportBoardRefDes, and the part
-                    ' after goes into ExportBoardType. Example: in "TypeA<TAB>U1" the tab is at
+                    ' Each item is "type<TAB>refdes" as built on the board screen. The part
+                    ' after the tab goes through GetFileName into ExportBoardRefDes, and the part
+                    ' before goes into ExportBoardType. Example: in "TypeA<TAB>U1" the tab is at
                     ' position 6, so Left takes 5 characters, "TypeA", and Right takes 8 - 6 = 2
                     ' characters, "U1". With nothing selected, lst1.Text is empty and InStr
                     ' returns 0. Left then gets -1 and raises, so the handler reports an error and
                     ' the screen does not change.
-                    ExportBoardRefDes = Microsoft.VisualBasic.Left(lst1.Text, InStr(1, lst1.Text, Chr(9), CompareMethod.Binary) - 1)
+                    ExportBoardRefDes = Microsoft.VisualBasic.Right(lst1.Text, Len(lst1.Text) - InStr(1, lst1.Text, Chr(9), CompareMethod.Binary))
                     ExportBoardRefDes = GetFileName(ExportBoardRefDes)
                     SOLRAZOFileClass.ExportBoardRefDes = ExportBoardRefDes
-                    SOLRAZOFileClass.ExportBoardType = Microsoft.VisualBasic.Right(lst1.Text, Len(lst1.Text) - InStr(1, lst1.Text, Chr(9), CompareMethod.Binary))
+                    SOLRAZOFileClass.ExportBoardType = Microsoft.VisualBasic.Left(lst1.Text, InStr(1, lst1.Text, Chr(9), CompareMethod.Binary) - 1)
                     SOLRAZOFileClass.ExportRecordID = "BOARD"
                 End If
                 ' Back retraces the forward path. Net tests came through Priority, component tests
@@ -1038,10 +1041,10 @@ ErrorHandler:
                     SOLRAZOFileClass.ExportBoardNumber = lst1.SelectedIndex
                     ' This is the same tab split as on the Back path. An empty selection raises in
                     ' Left and keeps the wizard on this screen.
-                    ExportBoardRefDes = Microsoft.VisualBasic.Left(lst1.Text, InStr(1, lst1.Text, Chr(9), CompareMethod.Binary) - 1)
+                    ExportBoardRefDes = Microsoft.VisualBasic.Right(lst1.Text, Len(lst1.Text) - InStr(1, lst1.Text, Chr(9), CompareMethod.Binary))
                     ExportBoardRefDes = GetFileName(ExportBoardRefDes)
                     SOLRAZOFileClass.ExportBoardRefDes = ExportBoardRefDes
-                    SOLRAZOFileClass.ExportBoardType = Microsoft.VisualBasic.Right(lst1.Text, Len(lst1.Text) - InStr(1, lst1.Text, Chr(9), CompareMethod.Binary))
+                    SOLRAZOFileClass.ExportBoardType = Microsoft.VisualBasic.Left(lst1.Text, InStr(1, lst1.Text, Chr(9), CompareMethod.Binary) - 1)
                     SOLRAZOFileClass.ExportRecordID = "BOARD"
                 End If
                 If SOLRAZOFileClass.FileOutputType = SOLRAZOFile.OutputTypes.SOLRAZONet Then

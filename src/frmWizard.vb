@@ -72,6 +72,8 @@ Friend Class frmWizard
         c = GetFileName(SOLRAZOFileClass.ExportBoardPath)
         c = c.Substring(0, c.Length - 4) & ".SOLRAZO"
         txt1.Text = SOLRAZOFileClass.ExportCADPath & "\" & c
+        ' Back from the prescan screen shows the file already chosen.
+        If SOLRAZOFileClass.FilePath <> "" Then txt1.Text = SOLRAZOFileClass.FilePath
         gbLeftOptions.Visible = False
         gbRightOptions.Visible = False
         chk1.Visible = False
@@ -754,23 +756,24 @@ BadErrorHandler:
         Else
           SOLRAZOFileClass.ExportBoardNumber = lst1.SelectedIndex()
           Dim tempName As String
-          ' The board is read from the selected line's text: the text before the tab goes through
-          ' GetFileName into ExportBoardRefDes. With nothing selected, lst1.Text is empty, InStr
-          ' returns 0, and Left with length -1 raises, which sends control to the error handler.
-          tempName = Microsoft.VisualBasic.Left(lst1.Text, InStr(1, lst1.Text, vbTab) - 1)
+          ' The board is read from the selected line's text: the RefDes after the tab goes through
+          ' GetFileName into ExportBoardRefDes, and the type before it into ExportBoardType. With
+          ' nothing selected, lst1.Text is empty, InStr returns 0, and Left with length -1 raises,
+          ' which sends control to the error handler.
+          tempName = Microsoft.VisualBasic.Right(lst1.Text, Len(lst1.Text) - InStr(1, lst1.Text, vbTab))
           Dim sRef As String = GetFileName(tempName)
           SOLRAZOFileClass.ExportBoardRefDes = sRef
           ' Right keeps the text after the tab. For the line "ABC<Tab>U1", the length is 6 and the
-          ' tab is at 4, so Right(text, 2) gives "U1".
-          SOLRAZOFileClass.ExportBoardType = Microsoft.VisualBasic.Right(lst1.Text, Len(lst1.Text) - InStr(1, lst1.Text, vbTab))
+          ' tab is at 4, so Right(text, 2) gives "U1"; Left(text, 3) gives "ABC".
+          SOLRAZOFileClass.ExportBoardType = Microsoft.VisualBasic.Left(lst1.Text, InStr(1, lst1.Text, vbTab) - 1)
           SOLRAZOFileClass.ExportRecordID = "BOARD"
         End If
         ' Net tests go back to PRIORITY. Component tests go back to PINTOPIN when the prober is
-        ' two-headed, and to TESTTYPE otherwise.
+        ' two-headed with no common lead, as Next came, and to TESTTYPE otherwise.
         If SOLRAZOFileClass.FileOutputType = SOLRAZOFile.OutputTypes.SOLRAZONet Then
           giScreenNumber = SCREEN_PRIORITY
         Else
-          If SOLRAZOFileClass.TwoHeadedProber = True Then
+          If SOLRAZOFileClass.TwoHeadedProber = True And SOLRAZOFileClass.CommonLead = False Then
             giScreenNumber = SCREEN_PINTOPIN
           Else
             giScreenNumber = SCREEN_TESTTYPE
@@ -865,8 +868,8 @@ BadErrorHandler:
         ' a message box is shown and the screen stays the same.
         If oFso.FileExists(txt1.Text) Then
           SOLRAZOFileClass.FilePath = txt1.Text
-          ' Setting FilePath comes first. txt1 then shows CCFile, which is hidden on the prescan
-          ' screen but is what Back restores.
+          ' Setting FilePath comes first; the start screen shows it again on Back. txt1 then
+          ' shows CCFile, which is hidden on the prescan screen.
           txt1.Text = SOLRAZOFileClass.CCFile
           giScreenNumber = SCREEN_PRESCAN
           SetupScreen()
@@ -956,10 +959,10 @@ BadErrorHandler:
         Else
           SOLRAZOFileClass.ExportBoardNumber = lst1.SelectedIndex()
           Dim tempName As String
-          tempName = Microsoft.VisualBasic.Left(lst1.Text, InStr(1, lst1.Text, vbTab) - 1)
+          tempName = Microsoft.VisualBasic.Right(lst1.Text, Len(lst1.Text) - InStr(1, lst1.Text, vbTab))
           Dim sRef As String = GetFileName(tempName)
           SOLRAZOFileClass.ExportBoardRefDes = sRef
-          SOLRAZOFileClass.ExportBoardType = Microsoft.VisualBasic.Right(lst1.Text, Len(lst1.Text) - InStr(1, lst1.Text, vbTab))
+          SOLRAZOFileClass.ExportBoardType = Microsoft.VisualBasic.Left(lst1.Text, InStr(1, lst1.Text, vbTab) - 1)
           SOLRAZOFileClass.ExportRecordID = "BOARD"
         End If
         ' Net tests then choose a preferred side. Component tests skip SIDE and go directly to
