@@ -121,6 +121,7 @@ Partial Friend Class SOLRAZOFile
 
 ErrorHandler:
         DisplayError("SOLRAZO IMPORT", "SOLRAZO File Pre Scan File")
+        If Not T Is Nothing Then T.Close()
         Return False
 
     End Function

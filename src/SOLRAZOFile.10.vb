@@ -262,8 +262,9 @@ Partial Friend Class SOLRAZOFile
                                     If CreateBottomSequence(oTextStreamBottom, sBottomSequenceID, sSequenceName, True) = False Then
                                         OutputStatus("ERROR Creating Bottom Sequence " & sSequenceName & " ID:" & sBottomSequenceID, ResultsObject, , oTextStreamBottom)
                                         bScanFile = False
+                                    Else
+                                        bCreateBottomSeq = True
                                     End If
-                                    bCreateBottomSeq = True
                                 End If
                             Case BoardSides.SOLRAZOBoth
                                 sSide = ""
@@ -633,15 +634,15 @@ Partial Friend Class SOLRAZOFile
                                 If sTEMP_Net_ID = "" Then
                                     'We need to create the net in the board
                                     ReDim Preserve NetListIdVariant(NetListIdVariant.Length) 'DD1MC-11690
+                                    ' The new net takes the slot just added by ReDim Preserve,
+                                    ' which is the last index, whether or not it is created.
+                                    iHitIndex = NetListIdVariant.Length - 1
 
                                     ' Passes -1 as the board argument and False as the last
                                     ' argument, where the all-boards branch passes the board index
                                     ' and True.
                                     If CreateNetComponent(-1, oNet, oTextStreamTop, oTextStreamBottom, sTopSequenceID, sBottomSequenceID, "TOP", sTEMP_Net_ID, False) = True Then
                                         OutputStatus("Created " & oNet.NetName & " Net in TOP Sequence", ResultsObject, oTextStreamTop)
-                                        ' The new net takes the slot just added by ReDim Preserve,
-                                        ' which is the last index.
-                                        iHitIndex = NetListIdVariant.Length - 1
                                         NetListIdVariant(iHitIndex).sId = sTEMP_Net_ID
                                         NetListIdVariant(iHitIndex).sNetName = oNet.NetName
                                         NetListIdVariant(iHitIndex).iNumberOfPins = 0
@@ -790,6 +791,8 @@ ErrHandler:
         ' Shows only a fixed title and text, with no detail of the runtime error, and then returns
         ' False.
         DisplayError("SOLRAZO IMPORT", "SOLRAZO File Scan File")
+        If oTextStreamTop IsNot Nothing Then oTextStreamTop.Close()
+        If oTextStreamBottom IsNot Nothing Then oTextStreamBottom.Close()
         ScanFile = False
     End Function
 

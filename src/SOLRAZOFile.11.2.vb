@@ -181,8 +181,7 @@ Partial Friend Class SOLRAZOFile
                                 ' Only a Test value of exactly "TRUE" creates the component. Any
                                 ' other value is logged as NOT CREATED TEST FALSE.
                                 If BoardTypes.Item(BoardTypeID).Components.Item(CompID).Test = "TRUE" Then
-                                    ' In the all-boards pass, a failed component is logged but
-                                    ' does not clear bGoodProcess.
+                                    ' A failed component is logged and clears bGoodProcess.
                                     If CreateComponent(BoardID, sTopOutputFilename, sBotOutputFilename, BoardTypes.Item(BoardTypeID).Components.Item(CompID), logTop, logBot, sTopSeqID, sBotSeqID, sSeq, sComment) = True Then
                                         Me.ResultsObject.Items.Add("Created component " & Boards.Item(BoardID).RefDes & " B" & BoardID & BoardTypes.Item(BoardTypeID).Components.Item(CompID).RefDes & " in " & sSeq & " sequence")
                                         Me.ResultsObject.SelectedIndex = (Me.ResultsObject.Items.Count - 1)
@@ -192,6 +191,7 @@ Partial Friend Class SOLRAZOFile
                                         CreateComponentPins(BoardTypeID, CompID, logTop, logBot, sComment, sSeq)
                                     Else
                                         Me.ResultsObject.Items.Add("ERROR Creating " & Boards.Item(BoardID).RefDes & " B" & BoardID & BoardTypes.Item(BoardTypeID).Components.Item(CompID).RefDes & " in " & sSeq & " Sequence")
+                                        bGoodProcess = False
                                         Me.ResultsObject.SelectedIndex = (Me.ResultsObject.Items.Count - 1)
                                         Me.ResultsObject.Refresh()
                                     End If
@@ -252,8 +252,9 @@ Partial Friend Class SOLRAZOFile
                                     If CreateBottomSequence(logBot, sBotSeqID, sBotOutputFilename, True) = False Then
                                         Me.ResultsObject.Items.Add("ERROR Creating Bottom Sequence " & sBotOutputFilename & " ID:" & sBotSeqID)
                                         bGoodProcess = False
+                                    Else
+                                        bBottomDone = True
                                     End If
-                                    bBottomDone = True
                                 End If
 
                             Case BoardSides.SOLRAZOBoth
@@ -373,7 +374,7 @@ Partial Friend Class SOLRAZOFile
                     ' The net records are skipped when the top sequence could not be created,
                     ' since they need its sequence ID.
                     If bTopDone = True Then
-                        ReDim NetNameIDs(0)
+                        ReDim NetNameIDs(-1)
 
                         ' Nets are walked in collection order. Any optimized order lives in
                         ' OptomizeSequence and is not used by this loop.
@@ -450,7 +451,7 @@ Partial Friend Class SOLRAZOFile
                     ' Bottom nets follow the same rules as top nets: one net component per name,
                     ' pins numbered within the net, and totals written at the end.
                     If bBottomDone = True Then
-                        ReDim NetNameIDs(0)
+                        ReDim NetNameIDs(-1)
 
                         For OptID = 1 To BottomNets.Count Step 1
                             System.Windows.Forms.Application.DoEvents()
@@ -662,7 +663,6 @@ Partial Friend Class SOLRAZOFile
 
         'Close the log files.
         logTop.Close()
-        ' The logs are closed only on the normal path. The error path goes straight to LocalError.
         logBot.Close()
         logTop = Nothing
         logBot = Nothing
@@ -674,6 +674,8 @@ Partial Friend Class SOLRAZOFile
 LocalError:
         ' DisplayError reports the runtime error, and then ScanFile returns False.
         DisplayError("SOLRAZO IMPORT", "SOLRAZO File Scan File")
+        If Not logTop Is Nothing Then logTop.Close()
+        If Not logBot Is Nothing Then logBot.Close()
         ScanFile = False
     End Function
 End Class

@@ -23,6 +23,7 @@ Partial Friend Class SOLRAZOFile
         Dim sSide As String = ""
 
         Try
+            CreateComponentPins = True
             ' Determine Pins in component
             iPinCount = BoardTypes(iBoardNumber).Components(iComponentNumber).Pins.Count
 
@@ -46,6 +47,7 @@ Partial Friend Class SOLRAZOFile
                     ' Now Create Pin Record
                     If Not CreatePin(sComponentId, lLoop, BoardTypes(iBoardNumber).Components(iComponentNumber).Pins(iPin1), tsTopLog, tsBottomLog, sComponentSide, sSide, Nothing) Then
                         ResultsObject.Items.Add("Error Creating Pin " & lLoop)
+                        CreateComponentPins = False
                         ResultsObject.SelectedIndex = ResultsObject.Items.Count - 1
                         ResultsObject.Refresh()
                     Else
@@ -86,6 +88,7 @@ Partial Friend Class SOLRAZOFile
                         End If
                         If Not CreatePin(sComponentId, lLoop, pThePin, tsTopLog, tsBottomLog, sComponentSide, sSide, pCommonPin) Then
                             ResultsObject.Items.Add("Error Creating Pin " & lLoop)
+                            CreateComponentPins = False
                             ResultsObject.SelectedIndex = ResultsObject.Items.Count - 1
                             ResultsObject.Refresh()
                         Else
@@ -134,6 +137,7 @@ Partial Friend Class SOLRAZOFile
                         Else
                             If Not CreatePin(sComponentId, lLoop, pThePin, tsTopLog, tsBottomLog, sComponentSide, sSide, pThePinToCommon) Then
                                 ResultsObject.Items.Add("Error Creating Pin " & lLoop)
+                                CreateComponentPins = False
                                 ResultsObject.SelectedIndex = ResultsObject.Items.Count - 1
                                 ResultsObject.Refresh()
                             Else
@@ -150,11 +154,13 @@ Partial Friend Class SOLRAZOFile
             ' An exception stops the remaining pins of this component. Records already written
             ' stay in the database.
             DisplayError("SOLRAZO IMPORT", "SOLRAZO File Create Component Pins: " & excep.Message)
+            CreateComponentPins = False
         End Try
     End Function
 
     ''' <summary>
-    ''' Scans every component probed from sSide for a pin on sCommonNet. The last matching pin wins.
+    ''' Scans every component probed from sSide for a pin on sCommonNet. The last matching pin far
+    ''' enough from pPin wins.
     ''' The result comes back only through pPin and pPin2; the return value is never set to True.
     ''' </summary>
     Public Function FindCommonNetPin(ByVal iBoardNumber As Integer, ByVal sCommonNet As String, ByRef pPin As SOLRAZOPin, ByRef pPin2 As SOLRAZOPin, ByVal sSide As String) As Boolean
@@ -191,17 +197,19 @@ Partial Friend Class SOLRAZOFile
                         If pTestPin.NetName = sCommonNet Then
                             pPin2 = pTestPin
                             ' A match lying within gMinimumSpacing of pPin in both X and Y is
-                            ' dropped, which covers the pin matching itself. A later match can
-                            ' still set pPin2 again.
+                            ' dropped for the last match that was far enough, which covers the pin
+                            ' matching itself. A later match can still set pPin2 again.
                             If (Math.Abs(CDbl(pTestPin.XLoc) - CDbl(pPin.XLoc)) < gMinimumSpacing) AndAlso (Math.Abs(CDbl(pTestPin.YLoc) - CDbl(pPin.YLoc)) < gMinimumSpacing) Then
-                                pPin2 = Nothing
+                                pPin2 = pCommonPin
+                            Else
+                                pCommonPin = pTestPin
                             End If
                         End If
                     Next lPinLoop
                 End If
             Next lCompLoop
             ' When no pin on the common net qualifies, both ByRef arguments change. pPin2 gets the
-            ' original pin and pPin becomes Nothing, because pCommonPin is never assigned. Callers
+            ' original pin and pPin becomes Nothing, because pCommonPin was never assigned. Callers
             ' must expect their pin variable to be replaced.
             If pPin2 Is Nothing Then
                 pPin2 = pExceptionPin
@@ -565,6 +573,7 @@ GetFieldValuesExcept:
             End If
 
             lResult = RegCloseKey(lResultKey)
+            lResultKey = 0
         End If
 
         ' Also get software mode
@@ -587,6 +596,7 @@ GetFieldValuesExcept:
             End If
 
             lResult = RegCloseKey(lResultKey)
+            lResultKey = 0
         End If
 
         ' A missing or zero voltage, resistance or frequency gives the three-space name. So does a
@@ -612,6 +622,7 @@ GetFieldValuesExcept:
         Exit Sub
 GetDefaultRangeExcept:
         DisplayError("SOLRAZO IMPORT", "SOLRAZO File Get Default Range")
+        If lResultKey <> 0 Then RegCloseKey(lResultKey)
     End Sub
 
 End Class

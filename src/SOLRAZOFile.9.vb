@@ -23,6 +23,7 @@ Partial Friend Class SOLRAZOFile
         Dim strLine As String
         Dim intLineCount As Integer
         Dim blnErr As Boolean
+        Dim objFileOpen As Scripting.TextStream = Nothing 'HANDLE FOR FILE.
 
         'IF NO ERROR OCCURS IN PROCEDURE RETURN
         'A True.
@@ -75,7 +76,6 @@ Partial Friend Class SOLRAZOFile
             Dim objFileSystemObj As New Scripting.FileSystemObject 'New File System Object
             ' The file is opened read-only with create set to False, so a missing path raises an
             ' error. TristateFalse reads it as ASCII.
-            Dim objFileOpen As Scripting.TextStream 'HANDLE FOR FILE.
             'LET OPEN FILE OPERATIONS BEGIN.
             'SET HANDLE TO THE FILE AND OPEN THE SOURCE FILE.
             objFileOpen = objFileSystemObj.OpenTextFile(.FilePath, Scripting.IOMode.ForReading, False, Scripting.Tristate.TristateFalse)
@@ -147,6 +147,7 @@ Partial Friend Class SOLRAZOFile
 ' entries made before the error stay as they were.
 errout:
         DisplayError("SOLRAZO IMPORT", "SOLRAZO File Pre Scan File")
+        If objFileOpen IsNot Nothing Then objFileOpen.Close()
         Return False
     End Function
 End Class
