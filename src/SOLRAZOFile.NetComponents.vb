@@ -242,9 +242,7 @@ Partial Friend Class SOLRAZOFile
             ' Val reads the leading number of the fourth field, so "3" gives 3 and text gives 0.
             vValues(20) = CInt(Val(sOptionValues(4)))
             vValues(21) = 0
-            ' The constant is used as a column index here, so changing its value moves where this
-            ' 0 is written.
-            vValues(NumberOfColumnInBoard) = 0
+            vValues(22) = 0
             vValues(23) = 0
             ' Each side keeps its own counter. The first top net and the first bottom net both get
             ' order 1.
@@ -307,9 +305,7 @@ Partial Friend Class SOLRAZOFile
             End If
             vValues(28) = False
             vValues(29) = ""
-            ' Another constant used as a column index, so its value decides which column receives
-            ' this empty string.
-            vValues(NumberOfColumnInPin) = ""
+            vValues(30) = ""
             vValues(31) = ""
             vValues(32) = True
             ' AddComponent returns the new id through iNetId. A return other than 0 skips this

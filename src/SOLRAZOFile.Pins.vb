@@ -140,7 +140,7 @@ Partial Friend Class SOLRAZOFile
             tsCurrentLog.WriteLine("  Pin Y2: " & vPin(19))
             vPin(20) = 0 '=z2
             vPin(21) = System.DBNull.Value
-            vPin(NumberOfColumnInBoard) = CInt(Val(vSettings(2))) '=com port
+            vPin(22) = CInt(Val(vSettings(2))) '=com port
             vPin(23) = bAllowProbe
             vPin(24) = False '=open detect
             vPin(25) = False '=history
@@ -148,7 +148,7 @@ Partial Friend Class SOLRAZOFile
             vPin(27) = pPin.AccessSurface
             vPin(28) = pPin.NetPotential
             vPin(29) = pPin.PinFunction
-            vPin(NumberOfColumnInPin) = pPin.PinDirection
+            vPin(30) = pPin.PinDirection
             ' Pad sizes are parsed with Val, so non-numeric text becomes 0 before conversion to
             ' mils.
             xSize = Val(pPin.XSize)
@@ -661,7 +661,7 @@ Partial Friend Class SOLRAZOFile
             tsCurrentLog.WriteLine("  Common Y: " & vPin(19))
             vPin(20) = 0 '=z2
             vPin(21) = System.DBNull.Value
-            vPin(NumberOfColumnInBoard) = CInt(Val(vSettings(2))) '=com port
+            vPin(22) = CInt(Val(vSettings(2))) '=com port
             vPin(23) = bAllowProbe
             vPin(24) = False '=open detect
             vPin(25) = False '=history

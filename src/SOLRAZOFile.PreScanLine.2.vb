@@ -3,10 +3,6 @@ Partial Friend Class SOLRAZOFile
     '-----------------------------------------------------------------------------------------
     ' BOARDQUEUE.DAT record format constants
     '-----------------------------------------------------------------------------------------
-    ''' <summary>
-    ''' Both constants are used as field indexes into a split record, not as counts. Field 22 is the
-    ''' net name and field 26 is read as the X position, with Y in field 27.
-    ''' </summary>
     Public Const NumberOfColumnInPin As Integer = 26
 
 
@@ -63,7 +59,7 @@ Partial Friend Class SOLRAZOFile
                 ' Field 1 holds the record type. "FILE TYPE" and "RECORD IDENTIFER" lines are
                 ' matched and ignored, and the text must match the file exactly. Any other type
                 ' falls through with no effect.
-                Select Case sSplit(1)
+                Select Case sSplit(RecordFields.eRecordID)
 
                     Case "FILE TYPE"
 
@@ -77,26 +73,26 @@ Partial Friend Class SOLRAZOFile
                             bValidData = False
                         End If
 
-                        ResultsObject.Items.Add("FILE TYPE: " & sSplit(1))
-                        ResultsObject.Items.Add("PROGRAM: " & sSplit(2))
-                        ResultsObject.Items.Add("VERSION: " & sSplit(3))
-                        ResultsObject.Items.Add("PANEL NAME: " & sSplit(4))
-                        ResultsObject.Items.Add("FILE NAME: " & sSplit(5))
-                        ResultsObject.Items.Add("PANEL LENGTH: " & sSplit(6))
-                        ResultsObject.Items.Add("PANEL WIDTH: " & sSplit(7))
-                        ResultsObject.Items.Add("FILE DATE: " & sSplit(8))
-                        ResultsObject.Items.Add("FILE TIME: " & sSplit(9))
-                        ResultsObject.Items.Add("UNITS: " & sSplit(10))
+                        ResultsObject.Items.Add("FILE TYPE: " & sSplit(InfoFields.eFileType))
+                        ResultsObject.Items.Add("PROGRAM: " & sSplit(InfoFields.eProgram))
+                        ResultsObject.Items.Add("VERSION: " & sSplit(InfoFields.eVersion))
+                        ResultsObject.Items.Add("PANEL NAME: " & sSplit(InfoFields.ePanelName))
+                        ResultsObject.Items.Add("FILE NAME: " & sSplit(InfoFields.eSourceFileName))
+                        ResultsObject.Items.Add("PANEL LENGTH: " & sSplit(InfoFields.ePanelLength))
+                        ResultsObject.Items.Add("PANEL WIDTH: " & sSplit(InfoFields.ePanelWidth))
+                        ResultsObject.Items.Add("FILE DATE: " & sSplit(InfoFields.eFileDate))
+                        ResultsObject.Items.Add("FILE TIME: " & sSplit(InfoFields.eFileTime))
+                        ResultsObject.Items.Add("UNITS: " & sSplit(InfoFields.eUnits))
                         ResultsObject.SelectedIndex = ResultsObject.Items.Count - 1
                         ResultsObject.Refresh()
 
-                        SourceFile = sSplit(5)
-                        PanelName = sSplit(4)
+                        SourceFile = sSplit(InfoFields.eSourceFileName)
+                        PanelName = sSplit(InfoFields.ePanelName)
                         ' A zero header size here lets the next BOARD record supply the panel
                         ' size.
-                        PanelSizeX = GetStringValue(sSplit(6))
-                        PanelSizeY = GetStringValue(sSplit(7))
-                        UnitOfMeasure = sSplit(10)
+                        PanelSizeX = GetStringValue(sSplit(InfoFields.ePanelLength))
+                        PanelSizeY = GetStringValue(sSplit(InfoFields.ePanelWidth))
+                        UnitOfMeasure = sSplit(InfoFields.eUnits)
 
                     Case "RECORD IDENTIFER"
 
@@ -109,7 +105,7 @@ Partial Friend Class SOLRAZOFile
 
                         ' Is this PIN in a Board Type we know about?
                         For iBrd = 1 To BoardTypes.Count
-                            If BoardTypes.Item(iBrd).BoardID = sSplit(2) Then
+                            If BoardTypes.Item(iBrd).BoardID = sSplit(RecordFields.eBoardID) Then
                                 bValidType = True
                                 Exit For
                             End If
@@ -122,7 +118,7 @@ Partial Friend Class SOLRAZOFile
                                 ' COMP records build. A pin is kept only if its COMP record came
                                 ' earlier in the file and had a pin count above zero. A lookup
                                 ' that throws and one that returns Nothing both count as no match.
-                                If BoardTypes.Item(iBrd).Components.Item(BoardTypes.Item(iBrd).BoardID & sSplit(3)) Is Nothing = False Then
+                                If BoardTypes.Item(iBrd).Components.Item(BoardTypes.Item(iBrd).BoardID & sSplit(RecordFields.eRefDes)) Is Nothing = False Then
                                     bValidType = True
                                 Else
                                     bValidType = False
@@ -139,17 +135,17 @@ Partial Friend Class SOLRAZOFile
                             ' Net Name column - Pin Net Name - column 22
                             sVariedPinType = ""
                             ' add this pin model to the component model
-                            BoardTypes.Item(iBrd).Components.Item(BoardTypes.Item(iBrd).BoardID & sSplit(3)).Pins.Add(sSplit(19), sSplit(5), sSplit(15), sSplit(16), sSplit(20), sSplit(21), _
-                                     sSplit(NumberOfColumnInBoard), sSplit(23), sSplit(24), sSplit(25), _
-                                     sSplit(NumberOfColumnInPin), sSplit(27), sSplit(28), sSplit(29), sSplit(30), _
-                                     sSplit(31), sSplit(32), sSplit(33), sSplit(3), sVariedPinType)
+                            BoardTypes.Item(iBrd).Components.Item(BoardTypes.Item(iBrd).BoardID & sSplit(RecordFields.eRefDes)).Pins.Add(sSplit(RecordFields.ePinNumber), sSplit(RecordFields.eGeometryName), sSplit(RecordFields.eRotation), sSplit(RecordFields.eComponentside), sSplit(RecordFields.ePinName), sSplit(RecordFields.ePinAccessSurface), _
+                                     sSplit(RecordFields.eNetName), sSplit(RecordFields.eNetPotential), sSplit(RecordFields.ePinFunction), sSplit(RecordFields.ePinDirection), _
+                                     sSplit(RecordFields.ePinX), sSplit(RecordFields.ePinY), sSplit(RecordFields.ePadX), sSplit(RecordFields.ePadY), sSplit(RecordFields.ePadShape), _
+                                     sSplit(RecordFields.ePinTechnology), sSplit(RecordFields.eDrillSize), sSplit(RecordFields.eComment), sSplit(RecordFields.eRefDes), sVariedPinType)
 
-                            If sSplit(NumberOfColumnInBoard) <> "" Then 'Add the Net to Collection
+                            If sSplit(RecordFields.eNetName) <> "" Then 'Add the Net to Collection
                                 ' scNets is keyed by the net name itself. Contains checks the key
                                 ' first, so a repeated name is not added a second time, which
                                 ' would raise. Collection keys compare without regard to case, so
                                 ' "GND" and "gnd" are one entry.
-                                If Not scNets.Contains(sSplit(NumberOfColumnInBoard)) Then scNets.Add(sSplit(NumberOfColumnInBoard), sSplit(NumberOfColumnInBoard))
+                                If Not scNets.Contains(sSplit(RecordFields.eNetName)) Then scNets.Add(sSplit(RecordFields.eNetName), sSplit(RecordFields.eNetName))
                             End If
 
                         End If
@@ -158,35 +154,35 @@ Partial Friend Class SOLRAZOFile
                         ' overwrites these values. The capture runs even when the record's board
                         ' type was not found. PIN and VIA records take the position straight from
                         ' fields 26 and 27.
-                        If sSplit(33) = "TopAlign1" Then
-                            ExportTopAlign1RefDes = sSplit(3)
-                            ExportTopAlign1Pin = sSplit(19)
-                            ExportTopAlign1X = GetStringValue(sSplit(26))
-                            ExportTopAlign1Y = GetStringValue(sSplit(27))
+                        If sSplit(RecordFields.eComment) = "TopAlign1" Then
+                            ExportTopAlign1RefDes = sSplit(RecordFields.eRefDes)
+                            ExportTopAlign1Pin = sSplit(RecordFields.ePinNumber)
+                            ExportTopAlign1X = GetStringValue(sSplit(RecordFields.ePinX))
+                            ExportTopAlign1Y = GetStringValue(sSplit(RecordFields.ePinY))
                         End If
 
-                        If sSplit(33) = "TopAlign2" Then
-                            ExportTopAlign2RefDes = sSplit(3)
-                            ExportTopAlign2Pin = sSplit(19)
-                            ExportTopAlign2X = GetStringValue(sSplit(26))
-                            ExportTopAlign2Y = GetStringValue(sSplit(27))
+                        If sSplit(RecordFields.eComment) = "TopAlign2" Then
+                            ExportTopAlign2RefDes = sSplit(RecordFields.eRefDes)
+                            ExportTopAlign2Pin = sSplit(RecordFields.ePinNumber)
+                            ExportTopAlign2X = GetStringValue(sSplit(RecordFields.ePinX))
+                            ExportTopAlign2Y = GetStringValue(sSplit(RecordFields.ePinY))
                         End If
 
-                        If sSplit(33) = "BottomAlign1" Then
-                            ExportBottomAlign1RefDes = sSplit(3)
-                            ExportBottomAlign1Pin = sSplit(19)
-                            ExportBottomAlign1X = GetStringValue(sSplit(26))
-                            ExportBottomAlign1Y = GetStringValue(sSplit(27))
+                        If sSplit(RecordFields.eComment) = "BottomAlign1" Then
+                            ExportBottomAlign1RefDes = sSplit(RecordFields.eRefDes)
+                            ExportBottomAlign1Pin = sSplit(RecordFields.ePinNumber)
+                            ExportBottomAlign1X = GetStringValue(sSplit(RecordFields.ePinX))
+                            ExportBottomAlign1Y = GetStringValue(sSplit(RecordFields.ePinY))
                         End If
 
-                        If sSplit(33) = "BottomAlign2" Then
-                            ExportBottomAlign2RefDes = sSplit(3)
-                            ExportBottomAlign2Pin = sSplit(19)
-                            ExportBottomAlign2X = GetStringValue(sSplit(26))
-                            ExportBottomAlign2Y = GetStringValue(sSplit(27))
+                        If sSplit(RecordFields.eComment) = "BottomAlign2" Then
+                            ExportBottomAlign2RefDes = sSplit(RecordFields.eRefDes)
+                            ExportBottomAlign2Pin = sSplit(RecordFields.ePinNumber)
+                            ExportBottomAlign2X = GetStringValue(sSplit(RecordFields.ePinX))
+                            ExportBottomAlign2Y = GetStringValue(sSplit(RecordFields.ePinY))
                         End If
 
-                        If GetStringValue(sSplit(26)) < 0 Or GetStringValue(sSplit(27)) < 0 Then
+                        If GetStringValue(sSplit(RecordFields.ePinX)) < 0 Or GetStringValue(sSplit(RecordFields.ePinY)) < 0 Then
                             bRetCode = False
                         End If
 
@@ -198,7 +194,7 @@ Partial Friend Class SOLRAZOFile
 
                         ' Is this VIA in a Board Type we know about?
                         For iBrd = 1 To BoardTypes.Count
-                            If BoardTypes.Item(iBrd).BoardID = sSplit(2) Then
+                            If BoardTypes.Item(iBrd).BoardID = sSplit(RecordFields.eBoardID) Then
                                 bValidType = True
                                 Exit For
                             End If
@@ -207,46 +203,46 @@ Partial Friend Class SOLRAZOFile
                         ' Add the Via
                         If bValidType = True Then
                             ' Net Name column - Pin Net Name - column 22
-                            BoardTypes.Item(iBrd).Vias.Add(sSplit(19), sSplit(5), sSplit(15), sSplit(16), sSplit(20), _
-                                                           sSplit(21), sSplit(NumberOfColumnInBoard), sSplit(23), _
-                                                           sSplit(24), sSplit(25), sSplit(NumberOfColumnInPin), sSplit(27), _
-                                                           sSplit(28), sSplit(29), sSplit(30), sSplit(31), sSplit(32), _
-                                                           sSplit(33), sSplit(3), "")
+                            BoardTypes.Item(iBrd).Vias.Add(sSplit(RecordFields.ePinNumber), sSplit(RecordFields.eGeometryName), sSplit(RecordFields.eRotation), sSplit(RecordFields.eComponentside), sSplit(RecordFields.ePinName), _
+                                                           sSplit(RecordFields.ePinAccessSurface), sSplit(RecordFields.eNetName), sSplit(RecordFields.eNetPotential), _
+                                                           sSplit(RecordFields.ePinFunction), sSplit(RecordFields.ePinDirection), sSplit(RecordFields.ePinX), sSplit(RecordFields.ePinY), _
+                                                           sSplit(RecordFields.ePadX), sSplit(RecordFields.ePadY), sSplit(RecordFields.ePadShape), sSplit(RecordFields.ePinTechnology), sSplit(RecordFields.eDrillSize), _
+                                                           sSplit(RecordFields.eComment), sSplit(RecordFields.eRefDes), "")
 
-                            If sSplit(NumberOfColumnInBoard) <> "" Then 'Add the Net to Collection
-                                If Not scNets.Contains(sSplit(NumberOfColumnInBoard)) Then scNets.Add(sSplit(NumberOfColumnInBoard), sSplit(NumberOfColumnInBoard))
+                            If sSplit(RecordFields.eNetName) <> "" Then 'Add the Net to Collection
+                                If Not scNets.Contains(sSplit(RecordFields.eNetName)) Then scNets.Add(sSplit(RecordFields.eNetName), sSplit(RecordFields.eNetName))
                             End If
                         End If
 
-                        If sSplit(33) = "TopAlign1" Then
-                            ExportTopAlign1RefDes = sSplit(3)
-                            ExportTopAlign1Pin = sSplit(19)
-                            ExportTopAlign1X = GetStringValue(sSplit(26))
-                            ExportTopAlign1Y = GetStringValue(sSplit(27))
+                        If sSplit(RecordFields.eComment) = "TopAlign1" Then
+                            ExportTopAlign1RefDes = sSplit(RecordFields.eRefDes)
+                            ExportTopAlign1Pin = sSplit(RecordFields.ePinNumber)
+                            ExportTopAlign1X = GetStringValue(sSplit(RecordFields.ePinX))
+                            ExportTopAlign1Y = GetStringValue(sSplit(RecordFields.ePinY))
                         End If
 
-                        If sSplit(33) = "TopAlign2" Then
-                            ExportTopAlign2RefDes = sSplit(3)
-                            ExportTopAlign2Pin = sSplit(19)
-                            ExportTopAlign2X = GetStringValue(sSplit(26))
-                            ExportTopAlign2Y = GetStringValue(sSplit(27))
+                        If sSplit(RecordFields.eComment) = "TopAlign2" Then
+                            ExportTopAlign2RefDes = sSplit(RecordFields.eRefDes)
+                            ExportTopAlign2Pin = sSplit(RecordFields.ePinNumber)
+                            ExportTopAlign2X = GetStringValue(sSplit(RecordFields.ePinX))
+                            ExportTopAlign2Y = GetStringValue(sSplit(RecordFields.ePinY))
                         End If
 
-                        If sSplit(33) = "BottomAlign1" Then
-                            ExportBottomAlign1RefDes = sSplit(3)
-                            ExportBottomAlign1Pin = sSplit(19)
-                            ExportBottomAlign1X = GetStringValue(sSplit(26))
-                            ExportBottomAlign1Y = GetStringValue(sSplit(27))
+                        If sSplit(RecordFields.eComment) = "BottomAlign1" Then
+                            ExportBottomAlign1RefDes = sSplit(RecordFields.eRefDes)
+                            ExportBottomAlign1Pin = sSplit(RecordFields.ePinNumber)
+                            ExportBottomAlign1X = GetStringValue(sSplit(RecordFields.ePinX))
+                            ExportBottomAlign1Y = GetStringValue(sSplit(RecordFields.ePinY))
                         End If
 
-                        If sSplit(33) = "BottomAlign2" Then
-                            ExportBottomAlign2RefDes = sSplit(3)
-                            ExportBottomAlign2Pin = sSplit(19)
-                            ExportBottomAlign2X = GetStringValue(sSplit(26))
-                            ExportBottomAlign2Y = GetStringValue(sSplit(27))
+                        If sSplit(RecordFields.eComment) = "BottomAlign2" Then
+                            ExportBottomAlign2RefDes = sSplit(RecordFields.eRefDes)
+                            ExportBottomAlign2Pin = sSplit(RecordFields.ePinNumber)
+                            ExportBottomAlign2X = GetStringValue(sSplit(RecordFields.ePinX))
+                            ExportBottomAlign2Y = GetStringValue(sSplit(RecordFields.ePinY))
                         End If
 
-                        If GetStringValue(sSplit(26)) < 0 Or GetStringValue(sSplit(27)) < 0 Then
+                        If GetStringValue(sSplit(RecordFields.ePinX)) < 0 Or GetStringValue(sSplit(RecordFields.ePinY)) < 0 Then
                             bRetCode = False
                         End If
 
@@ -256,12 +252,12 @@ Partial Friend Class SOLRAZOFile
 
                         ' Is this COMP in a Board Type we know about?
                         For iBrd = 1 To BoardTypes.Count
-                            If BoardTypes.Item(iBrd).BoardID = sSplit(2) Then
+                            If BoardTypes.Item(iBrd).BoardID = sSplit(RecordFields.eBoardID) Then
 
 
                                 ' Components with zero pins are other reference items for optical comps.
                                 ' ..and we dont want them.
-                                If CInt(Val(sSplit(12))) > 0 Then
+                                If CInt(Val(sSplit(RecordFields.eNumberOfPins))) > 0 Then
                                     bValidType = True
                                     Exit For
                                 End If
@@ -275,44 +271,44 @@ Partial Friend Class SOLRAZOFile
                             ' The last argument is the lookup key: board ID "B1" with field 3 "U5"
                             ' gives "B1U5". PIN records rebuild it the same way.
                             oSOLRAZOComponent = BoardTypes.Item(iBrd).Components.Add(oPins, _
-                                                                           sSplit(3), _
-                                                                           sSplit(4), _
-                                                                           sSplit(5), _
-                                                                           sSplit(6), _
-                                                                           sSplit(7), _
-                                                                           sSplit(8), _
-                                                                           sSplit(9), _
-                                                                           sSplit(10), _
-                                                                           sSplit(11), _
-                                                                           sSplit(12), _
-                                                                           sSplit(13), _
-                                                                           sSplit(14), _
-                                                                           sSplit(15), _
-                                                                           sSplit(16), _
-                                                                           sSplit(17), _
-                                                                           sSplit(18), _
-                                                                           sSplit(33), _
+                                                                           sSplit(RecordFields.eRefDes), _
+                                                                           sSplit(RecordFields.eComponentType), _
+                                                                           sSplit(RecordFields.eGeometryName), _
+                                                                           sSplit(RecordFields.ePartNumber), _
+                                                                           sSplit(RecordFields.eBoundaryScan), _
+                                                                           sSplit(RecordFields.eComponentPackage), _
+                                                                           sSplit(RecordFields.eComponentValue), _
+                                                                           sSplit(RecordFields.eComponentPTol), _
+                                                                           sSplit(RecordFields.eComponentNTol), _
+                                                                           sSplit(RecordFields.eNumberOfPins), _
+                                                                           sSplit(RecordFields.eCenterX), _
+                                                                           sSplit(RecordFields.eCenterY), _
+                                                                           sSplit(RecordFields.eRotation), _
+                                                                           sSplit(RecordFields.eComponentside), _
+                                                                           sSplit(RecordFields.eComponentHeight), _
+                                                                           sSplit(RecordFields.eComponentTest), _
+                                                                           sSplit(RecordFields.eComment), _
                                                                            BoardTypes.Item(iBrd).BoardID & _
-                                                                           sSplit(3))
+                                                                           sSplit(RecordFields.eRefDes))
 
 
                         End If
 
                     Case "BOARD"
 
-                        ResultsObject.Items.Add("BOARD: " & sSplit(2) & " : " & sSplit(3))
+                        ResultsObject.Items.Add("BOARD: " & sSplit(RecordFields.eBoardID) & " : " & sSplit(RecordFields.eRefDes))
                         ResultsObject.SelectedIndex = ResultsObject.Items.Count - 1
 
                         BoardRecordCount = BoardRecordCount + 1
 
-                        Boards.Add(GetStringValue(sSplit(13)), _
-                                   sSplit(2), _
-                                   sSplit(3), _
-                                   GetStringValue(sSplit(14)), _
-                                   GetStringValue(sSplit(15)), _
-                                   sSplit(16), _
-                                   GetStringValue(sSplit(28)), _
-                                   GetStringValue(sSplit(29)), _
+                        Boards.Add(GetStringValue(sSplit(RecordFields.eCenterX)), _
+                                   sSplit(RecordFields.eBoardID), _
+                                   sSplit(RecordFields.eRefDes), _
+                                   GetStringValue(sSplit(RecordFields.eCenterY)), _
+                                   GetStringValue(sSplit(RecordFields.eRotation)), _
+                                   sSplit(RecordFields.eComponentside), _
+                                   GetStringValue(sSplit(RecordFields.ePadX)), _
+                                   GetStringValue(sSplit(RecordFields.ePadY)), _
                                    "")
 
 
@@ -330,7 +326,7 @@ Partial Friend Class SOLRAZOFile
 
                         ' Is this a board type that we have seen before
                         For iBrd = 1 To BoardTypes.Count
-                            If BoardTypes.Item(iBrd).BoardID = sSplit(2) Then
+                            If BoardTypes.Item(iBrd).BoardID = sSplit(RecordFields.eBoardID) Then
                                 bValidType = True
                                 Exit For
                             End If
@@ -338,7 +334,7 @@ Partial Friend Class SOLRAZOFile
 
                         ' If not, create a new "BoardType" class
                         If bValidType = False Then
-                            BoardTypes.Add(sSplit(2), New Components, New Vias, New TestPoints, _
+                            BoardTypes.Add(sSplit(RecordFields.eBoardID), New Components, New Vias, New TestPoints, _
                                 New Probes, New Fiducials, New Holes, "")
                         End If
 
@@ -354,7 +350,7 @@ Partial Friend Class SOLRAZOFile
 
                         ' Is this TESTPOINT in a Board Type we know about?
                         For iBrd = 1 To BoardTypes.Count
-                            If BoardTypes.Item(iBrd).BoardID = sSplit(2) Then
+                            If BoardTypes.Item(iBrd).BoardID = sSplit(RecordFields.eBoardID) Then
                                 bValidType = True
                                 Exit For
                             End If
@@ -362,50 +358,50 @@ Partial Friend Class SOLRAZOFile
 
                         ' Add the TestPoint
                         If bValidType = True Then
-                            BoardTypes.Item(iBrd).TestPoints.Add(sSplit(19), sSplit(5), sSplit(15), sSplit(16), _
-                                                                 sSplit(20), sSplit(21), sSplit(NumberOfColumnInBoard), _
-                                                                 sSplit(23), sSplit(24), sSplit(25), sSplit(NumberOfColumnInPin), _
-                                                                 sSplit(27), sSplit(28), sSplit(29), sSplit(30), _
-                                                                 sSplit(31), sSplit(32), sSplit(33), sSplit(3), _
+                            BoardTypes.Item(iBrd).TestPoints.Add(sSplit(RecordFields.ePinNumber), sSplit(RecordFields.eGeometryName), sSplit(RecordFields.eRotation), sSplit(RecordFields.eComponentside), _
+                                                                 sSplit(RecordFields.ePinName), sSplit(RecordFields.ePinAccessSurface), sSplit(RecordFields.eNetName), _
+                                                                 sSplit(RecordFields.eNetPotential), sSplit(RecordFields.ePinFunction), sSplit(RecordFields.ePinDirection), sSplit(RecordFields.ePinX), _
+                                                                 sSplit(RecordFields.ePinY), sSplit(RecordFields.ePadX), sSplit(RecordFields.ePadY), sSplit(RecordFields.ePadShape), _
+                                                                 sSplit(RecordFields.ePinTechnology), sSplit(RecordFields.eDrillSize), sSplit(RecordFields.eComment), sSplit(RecordFields.eRefDes), _
                                                                  "")
 
-                            If sSplit(NumberOfColumnInBoard) <> "" Then 'Add the Net to Collection
-                                If Not scNets.Contains(sSplit(NumberOfColumnInBoard)) Then scNets.Add(sSplit(NumberOfColumnInBoard), sSplit(NumberOfColumnInBoard))
+                            If sSplit(RecordFields.eNetName) <> "" Then 'Add the Net to Collection
+                                If Not scNets.Contains(sSplit(RecordFields.eNetName)) Then scNets.Add(sSplit(RecordFields.eNetName), sSplit(RecordFields.eNetName))
                             End If
                         End If
 
                         ' The position comes from fields 13 and 14, with fields 26 and 27 used
                         ' wherever the first value is 0. Val returns 0 for empty text, so an empty
                         ' field 13 with "12.5" in field 26 gives X = 12.5.
-                        dValX = Val(sSplit(13))
-                        If dValX = 0 Then dValX = Val(sSplit(26))
-                        dValY = Val(sSplit(14))
-                        If dValY = 0 Then dValY = Val(sSplit(27))
+                        dValX = Val(sSplit(RecordFields.eCenterX))
+                        If dValX = 0 Then dValX = Val(sSplit(RecordFields.ePinX))
+                        dValY = Val(sSplit(RecordFields.eCenterY))
+                        If dValY = 0 Then dValY = Val(sSplit(RecordFields.ePinY))
 
-                        If sSplit(33) = "TopAlign1" Then
-                            ExportTopAlign1RefDes = sSplit(3)
-                            ExportTopAlign1Pin = sSplit(19)
+                        If sSplit(RecordFields.eComment) = "TopAlign1" Then
+                            ExportTopAlign1RefDes = sSplit(RecordFields.eRefDes)
+                            ExportTopAlign1Pin = sSplit(RecordFields.ePinNumber)
                             ExportTopAlign1X = dValX
                             ExportTopAlign1Y = dValY
                         End If
 
-                        If sSplit(33) = "TopAlign2" Then
-                            ExportTopAlign2RefDes = sSplit(3)
-                            ExportTopAlign2Pin = sSplit(19)
+                        If sSplit(RecordFields.eComment) = "TopAlign2" Then
+                            ExportTopAlign2RefDes = sSplit(RecordFields.eRefDes)
+                            ExportTopAlign2Pin = sSplit(RecordFields.ePinNumber)
                             ExportTopAlign2X = dValX
                             ExportTopAlign2Y = dValY
                         End If
 
-                        If sSplit(33) = "BottomAlign1" Then
-                            ExportBottomAlign1RefDes = sSplit(3)
-                            ExportBottomAlign1Pin = sSplit(19)
+                        If sSplit(RecordFields.eComment) = "BottomAlign1" Then
+                            ExportBottomAlign1RefDes = sSplit(RecordFields.eRefDes)
+                            ExportBottomAlign1Pin = sSplit(RecordFields.ePinNumber)
                             ExportBottomAlign1X = dValX
                             ExportBottomAlign1Y = dValY
                         End If
 
-                        If sSplit(33) = "BottomAlign2" Then
-                            ExportBottomAlign2RefDes = sSplit(3)
-                            ExportBottomAlign2Pin = sSplit(19)
+                        If sSplit(RecordFields.eComment) = "BottomAlign2" Then
+                            ExportBottomAlign2RefDes = sSplit(RecordFields.eRefDes)
+                            ExportBottomAlign2Pin = sSplit(RecordFields.ePinNumber)
                             ExportBottomAlign2X = dValX
                             ExportBottomAlign2Y = dValY
                         End If
@@ -421,7 +417,7 @@ Partial Friend Class SOLRAZOFile
 
                         ' Is this FIDUCIAL in a Board Type we know about?
                         For iBrd = 1 To BoardTypes.Count
-                            If BoardTypes.Item(iBrd).BoardID = sSplit(2) Then
+                            If BoardTypes.Item(iBrd).BoardID = sSplit(RecordFields.eBoardID) Then
                                 bValidType = True
                                 Exit For
                             End If
@@ -429,54 +425,54 @@ Partial Friend Class SOLRAZOFile
 
                         ' Add the Fiducial
                         If bValidType = True Then
-                            BoardTypes.Item(iBrd).Fiducials.Add(sSplit(19), sSplit(5), sSplit(15), sSplit(16), _
-                                                                sSplit(20), sSplit(21), sSplit(NumberOfColumnInBoard), _
-                                                                sSplit(23), sSplit(24), sSplit(25), sSplit(NumberOfColumnInPin), _
-                                                                sSplit(27), sSplit(28), sSplit(29), sSplit(30), _
-                                                                sSplit(31), sSplit(32), sSplit(33), sSplit(3), _
+                            BoardTypes.Item(iBrd).Fiducials.Add(sSplit(RecordFields.ePinNumber), sSplit(RecordFields.eGeometryName), sSplit(RecordFields.eRotation), sSplit(RecordFields.eComponentside), _
+                                                                sSplit(RecordFields.ePinName), sSplit(RecordFields.ePinAccessSurface), sSplit(RecordFields.eNetName), _
+                                                                sSplit(RecordFields.eNetPotential), sSplit(RecordFields.ePinFunction), sSplit(RecordFields.ePinDirection), sSplit(RecordFields.ePinX), _
+                                                                sSplit(RecordFields.ePinY), sSplit(RecordFields.ePadX), sSplit(RecordFields.ePadY), sSplit(RecordFields.ePadShape), _
+                                                                sSplit(RecordFields.ePinTechnology), sSplit(RecordFields.eDrillSize), sSplit(RecordFields.eComment), sSplit(RecordFields.eRefDes), _
                                                                 "")
                         Else
                             ' A fiducial whose board ID matches no board type, such as a
                             ' panel-level one, goes to PanelFiducials instead of being dropped.
-                            PanelFiducials.Add(sSplit(19), sSplit(5), sSplit(15), sSplit(16), _
-                                               sSplit(20), sSplit(21), sSplit(NumberOfColumnInBoard), _
-                                               sSplit(23), sSplit(24), sSplit(25), sSplit(NumberOfColumnInPin), _
-                                               sSplit(27), sSplit(28), sSplit(29), sSplit(30), _
-                                               sSplit(31), sSplit(32), sSplit(33), sSplit(3), _
+                            PanelFiducials.Add(sSplit(RecordFields.ePinNumber), sSplit(RecordFields.eGeometryName), sSplit(RecordFields.eRotation), sSplit(RecordFields.eComponentside), _
+                                               sSplit(RecordFields.ePinName), sSplit(RecordFields.ePinAccessSurface), sSplit(RecordFields.eNetName), _
+                                               sSplit(RecordFields.eNetPotential), sSplit(RecordFields.ePinFunction), sSplit(RecordFields.ePinDirection), sSplit(RecordFields.ePinX), _
+                                               sSplit(RecordFields.ePinY), sSplit(RecordFields.ePadX), sSplit(RecordFields.ePadY), sSplit(RecordFields.ePadShape), _
+                                               sSplit(RecordFields.ePinTechnology), sSplit(RecordFields.eDrillSize), sSplit(RecordFields.eComment), sSplit(RecordFields.eRefDes), _
                                                "")
                         End If
 
                         ' Same fallback as test points: fields 13 and 14 first, then 26 and 27
                         ' where the value is 0.
-                        dValX = Val(sSplit(13))
-                        If dValX = 0 Then dValX = Val(sSplit(26))
-                        dValY = Val(sSplit(14))
-                        If dValY = 0 Then dValY = Val(sSplit(27))
+                        dValX = Val(sSplit(RecordFields.eCenterX))
+                        If dValX = 0 Then dValX = Val(sSplit(RecordFields.ePinX))
+                        dValY = Val(sSplit(RecordFields.eCenterY))
+                        If dValY = 0 Then dValY = Val(sSplit(RecordFields.ePinY))
 
-                        If sSplit(33) = "TopAlign1" Then
-                            ExportTopAlign1RefDes = sSplit(3)
-                            ExportTopAlign1Pin = sSplit(19)
+                        If sSplit(RecordFields.eComment) = "TopAlign1" Then
+                            ExportTopAlign1RefDes = sSplit(RecordFields.eRefDes)
+                            ExportTopAlign1Pin = sSplit(RecordFields.ePinNumber)
                             ExportTopAlign1X = dValX
                             ExportTopAlign1Y = dValY
                         End If
 
-                        If sSplit(33) = "TopAlign2" Then
-                            ExportTopAlign2RefDes = sSplit(3)
-                            ExportTopAlign2Pin = sSplit(19)
+                        If sSplit(RecordFields.eComment) = "TopAlign2" Then
+                            ExportTopAlign2RefDes = sSplit(RecordFields.eRefDes)
+                            ExportTopAlign2Pin = sSplit(RecordFields.ePinNumber)
                             ExportTopAlign2X = dValX
                             ExportTopAlign2Y = dValY
                         End If
 
-                        If sSplit(33) = "BottomAlign1" Then
-                            ExportBottomAlign1RefDes = sSplit(3)
-                            ExportBottomAlign1Pin = sSplit(19)
+                        If sSplit(RecordFields.eComment) = "BottomAlign1" Then
+                            ExportBottomAlign1RefDes = sSplit(RecordFields.eRefDes)
+                            ExportBottomAlign1Pin = sSplit(RecordFields.ePinNumber)
                             ExportBottomAlign1X = dValX
                             ExportBottomAlign1Y = dValY
                         End If
 
-                        If sSplit(33) = "BottomAlign2" Then
-                            ExportBottomAlign2RefDes = sSplit(3)
-                            ExportBottomAlign2Pin = sSplit(19)
+                        If sSplit(RecordFields.eComment) = "BottomAlign2" Then
+                            ExportBottomAlign2RefDes = sSplit(RecordFields.eRefDes)
+                            ExportBottomAlign2Pin = sSplit(RecordFields.ePinNumber)
                             ExportBottomAlign2X = dValX
                             ExportBottomAlign2Y = dValY
                         End If
@@ -492,7 +488,7 @@ Partial Friend Class SOLRAZOFile
 
                         ' Is this PROBE in a Board Type we know about?
                         For iBrd = 1 To BoardTypes.Count
-                            If BoardTypes.Item(iBrd).BoardID = sSplit(2) Then
+                            If BoardTypes.Item(iBrd).BoardID = sSplit(RecordFields.eBoardID) Then
                                 bValidType = True
                                 Exit For
                             End If
@@ -501,7 +497,7 @@ Partial Friend Class SOLRAZOFile
                         ' A probe with both field 26 and field 27 exactly 0 is dropped, even on a
                         ' known board. One zero coordinate alone keeps it. ProbeRecordCount has
                         ' already counted it, and probe records set no alignment points.
-                        If GetStringValue(sSplit(26)) = 0 And GetStringValue(sSplit(27)) = 0 Then
+                        If GetStringValue(sSplit(RecordFields.ePinX)) = 0 And GetStringValue(sSplit(RecordFields.ePinY)) = 0 Then
                             bValidType = False
                         End If
 
@@ -509,31 +505,31 @@ Partial Friend Class SOLRAZOFile
                         If bValidType = True Then
 
                             ' Net Name column - Pin Net Name - column 22
-                            BoardTypes.Item(iBrd).Probes.Add(sSplit(19), sSplit(5), sSplit(15), sSplit(16), sSplit(20), sSplit(21), _
-                                                             sSplit(NumberOfColumnInBoard), sSplit(23), sSplit(24), sSplit(25), sSplit(NumberOfColumnInPin), _
-                                                             sSplit(27), sSplit(28), sSplit(29), sSplit(30), sSplit(31), sSplit(32), _
-                                                             sSplit(33), sSplit(3), "")
+                            BoardTypes.Item(iBrd).Probes.Add(sSplit(RecordFields.ePinNumber), sSplit(RecordFields.eGeometryName), sSplit(RecordFields.eRotation), sSplit(RecordFields.eComponentside), sSplit(RecordFields.ePinName), sSplit(RecordFields.ePinAccessSurface), _
+                                                             sSplit(RecordFields.eNetName), sSplit(RecordFields.eNetPotential), sSplit(RecordFields.ePinFunction), sSplit(RecordFields.ePinDirection), sSplit(RecordFields.ePinX), _
+                                                             sSplit(RecordFields.ePinY), sSplit(RecordFields.ePadX), sSplit(RecordFields.ePadY), sSplit(RecordFields.ePadShape), sSplit(RecordFields.ePinTechnology), sSplit(RecordFields.eDrillSize), _
+                                                             sSplit(RecordFields.eComment), sSplit(RecordFields.eRefDes), "")
 
-                            If sSplit(NumberOfColumnInBoard) <> "" Then 'Add the Net to Collection
-                                If Not scNets.Contains(sSplit(NumberOfColumnInBoard)) Then scNets.Add(sSplit(NumberOfColumnInBoard), sSplit(NumberOfColumnInBoard))
+                            If sSplit(RecordFields.eNetName) <> "" Then 'Add the Net to Collection
+                                If Not scNets.Contains(sSplit(RecordFields.eNetName)) Then scNets.Add(sSplit(RecordFields.eNetName), sSplit(RecordFields.eNetName))
                             End If
                         End If
 
-                        If GetStringValue(sSplit(26)) < 0 Or GetStringValue(sSplit(27)) < 0 Then
+                        If GetStringValue(sSplit(RecordFields.ePinX)) < 0 Or GetStringValue(sSplit(RecordFields.ePinY)) < 0 Then
                             bRetCode = False
                         End If
 
                     Case "HOLE"
 
                         'Save Panelization Align pins 
-                        If sSplit(33) = "Align1" Then AlignPin1 = sSplit(3)
+                        If sSplit(RecordFields.eComment) = "Align1" Then AlignPin1 = sSplit(RecordFields.eRefDes)
                         ' Only field 3 is kept for the Align1 and Align2 tags. These are separate
                         ' from the TopAlign and BottomAlign points set below.
-                        If sSplit(33) = "Align2" Then AlignPin2 = sSplit(3)
+                        If sSplit(RecordFields.eComment) = "Align2" Then AlignPin2 = sSplit(RecordFields.eRefDes)
                         'SOLRAZO generation doesn't know Board order
                         ' Is this HOLE in a Board Type we know about?
                         For iBrd = 1 To BoardTypes.Count
-                            If BoardTypes.Item(iBrd).BoardID = sSplit(2) Then
+                            If BoardTypes.Item(iBrd).BoardID = sSplit(RecordFields.eBoardID) Then
                                 bValidType = True
                                 Exit For
                             End If
@@ -544,54 +540,53 @@ Partial Friend Class SOLRAZOFile
                             ' Holes pass "" where other features pass field 33, so the tag is not
                             ' stored with the hole. Holes with an unmatched board ID go to
                             ' PanelHoles.
-                            BoardTypes.Item(iBrd).Holes.Add(sSplit(19), sSplit(5), sSplit(15), sSplit(16), _
-                                                            sSplit(20), sSplit(21), sSplit(NumberOfColumnInBoard), _
-                                                            sSplit(23), sSplit(24), sSplit(25), sSplit(NumberOfColumnInPin), _
-                                                            sSplit(27), sSplit(28), sSplit(29), sSplit(30), _
-                                                            sSplit(31), sSplit(32), "", sSplit(3), "")
+                            BoardTypes.Item(iBrd).Holes.Add(sSplit(RecordFields.ePinNumber), sSplit(RecordFields.eGeometryName), sSplit(RecordFields.eRotation), sSplit(RecordFields.eComponentside), _
+                                                            sSplit(RecordFields.ePinName), sSplit(RecordFields.ePinAccessSurface), sSplit(RecordFields.eNetName), _
+                                                            sSplit(RecordFields.eNetPotential), sSplit(RecordFields.ePinFunction), sSplit(RecordFields.ePinDirection), sSplit(RecordFields.ePinX), _
+                                                            sSplit(RecordFields.ePinY), sSplit(RecordFields.ePadX), sSplit(RecordFields.ePadY), sSplit(RecordFields.ePadShape), _
+                                                            sSplit(RecordFields.ePinTechnology), sSplit(RecordFields.eDrillSize), "", sSplit(RecordFields.eRefDes), "")
 
                         Else
 
                             'no asignet Board i.e. Panelization hole corrds
-                            PanelHoles.Add(sSplit(19), sSplit(5), sSplit(15), sSplit(16), _
-                                           sSplit(20), sSplit(21), sSplit(NumberOfColumnInBoard), _
-                                           sSplit(23), sSplit(24), sSplit(25), sSplit(NumberOfColumnInPin), _
-                                           sSplit(27), sSplit(28), sSplit(29), sSplit(30), _
-                                           sSplit(31), sSplit(32), "", sSplit(3), "")
+                            PanelHoles.Add(sSplit(RecordFields.ePinNumber), sSplit(RecordFields.eGeometryName), sSplit(RecordFields.eRotation), sSplit(RecordFields.eComponentside), _
+                                           sSplit(RecordFields.ePinName), sSplit(RecordFields.ePinAccessSurface), sSplit(RecordFields.eNetName), _
+                                           sSplit(RecordFields.eNetPotential), sSplit(RecordFields.ePinFunction), sSplit(RecordFields.ePinDirection), sSplit(RecordFields.ePinX), _
+                                           sSplit(RecordFields.ePinY), sSplit(RecordFields.ePadX), sSplit(RecordFields.ePadY), sSplit(RecordFields.ePadShape), _
+                                           sSplit(RecordFields.ePinTechnology), sSplit(RecordFields.eDrillSize), "", sSplit(RecordFields.eRefDes), "")
 
                         End If
 
-                        dValX = Val(sSplit(13))
-                        ' NumberOfColumnInPin is 26, so this is the same field-26 fallback the
-                        ' other feature types use.
-                        If dValX = 0 Then dValX = Val(sSplit(NumberOfColumnInPin))
-                        dValY = Val(sSplit(14))
-                        If dValY = 0 Then dValY = Val(sSplit(27))
+                        dValX = Val(sSplit(RecordFields.eCenterX))
+                        ' The same field-26 fallback the other feature types use.
+                        If dValX = 0 Then dValX = Val(sSplit(RecordFields.ePinX))
+                        dValY = Val(sSplit(RecordFields.eCenterY))
+                        If dValY = 0 Then dValY = Val(sSplit(RecordFields.ePinY))
 
-                        If sSplit(33) = "TopAlign1" Then
-                            ExportTopAlign1RefDes = sSplit(3)
-                            ExportTopAlign1Pin = sSplit(19)
+                        If sSplit(RecordFields.eComment) = "TopAlign1" Then
+                            ExportTopAlign1RefDes = sSplit(RecordFields.eRefDes)
+                            ExportTopAlign1Pin = sSplit(RecordFields.ePinNumber)
                             ExportTopAlign1X = dValX
                             ExportTopAlign1Y = dValY
                         End If
 
-                        If sSplit(33) = "TopAlign2" Then
-                            ExportTopAlign2RefDes = sSplit(3)
-                            ExportTopAlign2Pin = sSplit(19)
+                        If sSplit(RecordFields.eComment) = "TopAlign2" Then
+                            ExportTopAlign2RefDes = sSplit(RecordFields.eRefDes)
+                            ExportTopAlign2Pin = sSplit(RecordFields.ePinNumber)
                             ExportTopAlign2X = dValX
                             ExportTopAlign2Y = dValY
                         End If
 
-                        If sSplit(33) = "BottomAlign1" Then
-                            ExportBottomAlign1RefDes = sSplit(3)
-                            ExportBottomAlign1Pin = sSplit(19)
+                        If sSplit(RecordFields.eComment) = "BottomAlign1" Then
+                            ExportBottomAlign1RefDes = sSplit(RecordFields.eRefDes)
+                            ExportBottomAlign1Pin = sSplit(RecordFields.ePinNumber)
                             ExportBottomAlign1X = dValX
                             ExportBottomAlign1Y = dValY
                         End If
 
-                        If sSplit(33) = "BottomAlign2" Then
-                            ExportBottomAlign2RefDes = sSplit(3)
-                            ExportBottomAlign2Pin = sSplit(19)
+                        If sSplit(RecordFields.eComment) = "BottomAlign2" Then
+                            ExportBottomAlign2RefDes = sSplit(RecordFields.eRefDes)
+                            ExportBottomAlign2Pin = sSplit(RecordFields.ePinNumber)
                             ExportBottomAlign2X = dValX
                             ExportBottomAlign2Y = dValY
                         End If

@@ -42,7 +42,7 @@ Partial Friend Class SOLRAZOFile
             ' return True.
             If Len(sLine) > 0 And Left(sLine, 3) <> "EOF" Then
                 ' SplitLine is expected to fill sFields with the line's fields, with the record
-                ' type at index 1, since every case below keys on sFields(1).
+                ' type at index 1, since every case below keys on field 1.
                 Call SplitLine(sLine, sFields)
                 ' Data records must have upper bound 33, that is indices 0 to 33, while the first
                 ' two lines are exempt because the header has its own layout. A short line is only
@@ -58,7 +58,7 @@ Partial Friend Class SOLRAZOFile
                 End If
                 ' Record types not listed here fall through with no action, after the field-count
                 ' check above has already run on them.
-                Select Case sFields(1)
+                Select Case sFields(RecordFields.eRecordID)
                     Case "FILE TYPE"
                         'no action needed
                     Case "SOLRAZO ASCII CAD"
@@ -68,26 +68,26 @@ Partial Friend Class SOLRAZOFile
                             PreScanLine = False
                         End If
                         ' Field 1 is the record type itself, so the header data starts at field 2.
-                        ResultsObject.Items.Add("FILE TYPE: " & sFields(1))
-                        ResultsObject.Items.Add("PROGRAM: " & sFields(2))
-                        ResultsObject.Items.Add("VERSION: " & sFields(3))
-                        ResultsObject.Items.Add("PANEL NAME: " & sFields(4))
-                        ResultsObject.Items.Add("FILE NAME: " & sFields(5))
-                        ResultsObject.Items.Add("PANEL LENGTH: " & sFields(6))
-                        ResultsObject.Items.Add("PANEL WIDTH: " & sFields(7))
-                        ResultsObject.Items.Add("FILE DATE: " & sFields(8))
-                        ResultsObject.Items.Add("FILE TIME: " & sFields(9))
-                        ResultsObject.Items.Add("UNITS: " & sFields(10))
+                        ResultsObject.Items.Add("FILE TYPE: " & sFields(InfoFields.eFileType))
+                        ResultsObject.Items.Add("PROGRAM: " & sFields(InfoFields.eProgram))
+                        ResultsObject.Items.Add("VERSION: " & sFields(InfoFields.eVersion))
+                        ResultsObject.Items.Add("PANEL NAME: " & sFields(InfoFields.ePanelName))
+                        ResultsObject.Items.Add("FILE NAME: " & sFields(InfoFields.eSourceFileName))
+                        ResultsObject.Items.Add("PANEL LENGTH: " & sFields(InfoFields.ePanelLength))
+                        ResultsObject.Items.Add("PANEL WIDTH: " & sFields(InfoFields.ePanelWidth))
+                        ResultsObject.Items.Add("FILE DATE: " & sFields(InfoFields.eFileDate))
+                        ResultsObject.Items.Add("FILE TIME: " & sFields(InfoFields.eFileTime))
+                        ResultsObject.Items.Add("UNITS: " & sFields(InfoFields.eUnits))
                         ResultsObject.SelectedIndex = ResultsObject.Items.Count - 1
                         ResultsObject.Refresh()
                         ' These values stay on the instance for the later import. In the BOARD
                         ' case, PanelSizeX and PanelSizeY also decide whether a board's size
                         ' replaces the panel size.
-                        SourceFile = sFields(5)
-                        PanelName = sFields(4)
-                        PanelSizeX = GetStringValue(sFields(6))
-                        PanelSizeY = GetStringValue(sFields(7))
-                        UnitOfMeasure = sFields(10)
+                        SourceFile = sFields(InfoFields.eSourceFileName)
+                        PanelName = sFields(InfoFields.ePanelName)
+                        PanelSizeX = GetStringValue(sFields(InfoFields.ePanelLength))
+                        PanelSizeY = GetStringValue(sFields(InfoFields.ePanelWidth))
+                        UnitOfMeasure = sFields(InfoFields.eUnits)
                     Case "RECORD IDENTIFER"
                         'no action needed
                     Case "PIN"
@@ -99,7 +99,7 @@ Partial Friend Class SOLRAZOFile
                         ' exist only for boards already seen on a BOARD line, so pins for a board
                         ' declared later in the file are not stored.
                         For nCtr = 1 To Me.BoardTypes.Count
-                            If Me.BoardTypes(nCtr).BoardID = sFields(2) Then
+                            If Me.BoardTypes(nCtr).BoardID = sFields(RecordFields.eBoardID) Then
                                 bBoardFile = True
                                 Exit For
                             End If
@@ -114,7 +114,7 @@ Partial Friend Class SOLRAZOFile
                                 ' the pin unstored, whether the lookup returns Nothing or throws.
                                 ' That includes COMP records skipped because field 12 was not
                                 ' positive.
-                                If Not Me.BoardTypes(nCtr).Components(Me.BoardTypes(nCtr).BoardID & sFields(3)) Is Nothing Then
+                                If Not Me.BoardTypes(nCtr).Components(Me.BoardTypes(nCtr).BoardID & sFields(RecordFields.eRefDes)) Is Nothing Then
                                     bBoardFile = True
                                 Else
                                     bBoardFile = False
@@ -124,38 +124,35 @@ Partial Friend Class SOLRAZOFile
                             End Try
                             If bBoardFile = True Then
                                 ' Field 19 goes first and the designator from field 3 goes second
-                                ' to last. NumberOfColumnInBoard and NumberOfColumnInPin select
-                                ' the columns for the slots between fields 21 and 23 and between
-                                ' 29 and 31. The last argument is always an empty string.
-                                Me.BoardTypes.Item(nCtr).Components.Item(Me.BoardTypes.Item(nCtr).BoardID & sFields(3)).Pins.Add _
-                                 (sFields(19) _
-                                 , sFields(5) _
-                                 , sFields(15) _
-                                 , sFields(16) _
-                                 , sFields(20) _
-                                 , sFields(21) _
-                                 , sFields(NumberOfColumnInBoard) _
-                                 , sFields(23) _
-                                 , sFields(24) _
-                                 , sFields(25) _
-                                 , sFields(26) _
-                                 , sFields(27) _
-                                 , sFields(28) _
-                                 , sFields(29) _
-                                 , sFields(NumberOfColumnInPin) _
-                                 , sFields(31) _
-                                 , sFields(32) _
-                                 , sFields(33) _
-                                 , sFields(3) _
+                                ' to last. The last argument is always an empty string.
+                                Me.BoardTypes.Item(nCtr).Components.Item(Me.BoardTypes.Item(nCtr).BoardID & sFields(RecordFields.eRefDes)).Pins.Add _
+                                 (sFields(RecordFields.ePinNumber) _
+                                 , sFields(RecordFields.eGeometryName) _
+                                 , sFields(RecordFields.eRotation) _
+                                 , sFields(RecordFields.eComponentside) _
+                                 , sFields(RecordFields.ePinName) _
+                                 , sFields(RecordFields.ePinAccessSurface) _
+                                 , sFields(RecordFields.eNetName) _
+                                 , sFields(RecordFields.eNetPotential) _
+                                 , sFields(RecordFields.ePinFunction) _
+                                 , sFields(RecordFields.ePinDirection) _
+                                 , sFields(RecordFields.ePinX) _
+                                 , sFields(RecordFields.ePinY) _
+                                 , sFields(RecordFields.ePadX) _
+                                 , sFields(RecordFields.ePadY) _
+                                 , sFields(RecordFields.ePadShape) _
+                                 , sFields(RecordFields.ePinTechnology) _
+                                 , sFields(RecordFields.eDrillSize) _
+                                 , sFields(RecordFields.eComment) _
+                                 , sFields(RecordFields.eRefDes) _
                                  , "" _
                                  )
-                                ' The column chosen by NumberOfColumnInBoard is used as a net
-                                ' name. Non-empty names are added to scNets, keyed by the name
+                                ' Non-empty net names are added to scNets, keyed by the name
                                 ' itself, and the Contains check means each name is added only
                                 ' once.
-                                If sFields(NumberOfColumnInBoard) <> "" Then
-                                    If Me.scNets.Contains(sFields(NumberOfColumnInBoard)) = False Then
-                                        scNets.Add(sFields(NumberOfColumnInBoard), sFields(NumberOfColumnInBoard))
+                                If sFields(RecordFields.eNetName) <> "" Then
+                                    If Me.scNets.Contains(sFields(RecordFields.eNetName)) = False Then
+                                        scNets.Add(sFields(RecordFields.eNetName), sFields(RecordFields.eNetName))
                                     End If
                                 End If
                             End If
@@ -168,44 +165,44 @@ Partial Friend Class SOLRAZOFile
                         ' records take the point from fields 26 and 27, and they capture it even
                         ' when the pin itself was not stored.
                         If m_TopAlign1Set = False Then
-                            If sFields(33) = "TopAlign1" Then
-                                ExportTopAlign1RefDes = sFields(3)
-                                ExportTopAlign1Pin = sFields(19)
-                                ExportTopAlign1X = GetStringValue(sFields(26))
-                                ExportTopAlign1Y = GetStringValue(sFields(27))
+                            If sFields(RecordFields.eComment) = "TopAlign1" Then
+                                ExportTopAlign1RefDes = sFields(RecordFields.eRefDes)
+                                ExportTopAlign1Pin = sFields(RecordFields.ePinNumber)
+                                ExportTopAlign1X = GetStringValue(sFields(RecordFields.ePinX))
+                                ExportTopAlign1Y = GetStringValue(sFields(RecordFields.ePinY))
                                 m_TopAlign1Set = True
                             End If
                         End If
                         If m_TopAlign2Set = False Then
-                            If sFields(33) = "TopAlign2" Then
-                                ExportTopAlign2RefDes = sFields(3)
-                                ExportTopAlign2Pin = sFields(19)
-                                ExportTopAlign2X = GetStringValue(sFields(26))
-                                ExportTopAlign2Y = GetStringValue(sFields(27))
+                            If sFields(RecordFields.eComment) = "TopAlign2" Then
+                                ExportTopAlign2RefDes = sFields(RecordFields.eRefDes)
+                                ExportTopAlign2Pin = sFields(RecordFields.ePinNumber)
+                                ExportTopAlign2X = GetStringValue(sFields(RecordFields.ePinX))
+                                ExportTopAlign2Y = GetStringValue(sFields(RecordFields.ePinY))
                                 m_TopAlign2Set = True
                             End If
                         End If
                         If m_BottomAlign1Set = False Then
-                            If sFields(33) = "BottomAlign1" Then
-                                ExportBottomAlign1RefDes = sFields(3)
-                                ExportBottomAlign1Pin = sFields(19)
-                                ExportBottomAlign1X = GetStringValue(sFields(26))
-                                ExportBottomAlign1Y = GetStringValue(sFields(27))
+                            If sFields(RecordFields.eComment) = "BottomAlign1" Then
+                                ExportBottomAlign1RefDes = sFields(RecordFields.eRefDes)
+                                ExportBottomAlign1Pin = sFields(RecordFields.ePinNumber)
+                                ExportBottomAlign1X = GetStringValue(sFields(RecordFields.ePinX))
+                                ExportBottomAlign1Y = GetStringValue(sFields(RecordFields.ePinY))
                                 m_BottomAlign1Set = True
                             End If
                         End If
                         If m_BottomAlign2Set = False Then
-                            If sFields(33) = "BottomAlign2" Then
-                                ExportBottomAlign2RefDes = sFields(3)
-                                ExportBottomAlign2Pin = sFields(19)
-                                ExportBottomAlign2X = GetStringValue(sFields(26))
-                                ExportBottomAlign2Y = GetStringValue(sFields(27))
+                            If sFields(RecordFields.eComment) = "BottomAlign2" Then
+                                ExportBottomAlign2RefDes = sFields(RecordFields.eRefDes)
+                                ExportBottomAlign2Pin = sFields(RecordFields.ePinNumber)
+                                ExportBottomAlign2X = GetStringValue(sFields(RecordFields.ePinX))
+                                ExportBottomAlign2Y = GetStringValue(sFields(RecordFields.ePinY))
                                 m_BottomAlign2Set = True
                             End If
                         End If
                         ' A negative X or Y in fields 26 or 27 only clears bPreScanLine. The pin
                         ' has already been stored and PreScanLine is not changed.
-                        If GetStringValue(sFields(26)) < 0 Or GetStringValue(sFields(27)) < 0 Then
+                        If GetStringValue(sFields(RecordFields.ePinX)) < 0 Or GetStringValue(sFields(RecordFields.ePinY)) < 0 Then
                             bPreScanLine = False
                         End If
                     ' Vias add to ViaRecordCount only. Unlike pins and test points, they do not
@@ -213,7 +210,7 @@ Partial Friend Class SOLRAZOFile
                     Case "VIA"
                         ViaRecordCount = ViaRecordCount + 1
                         For nCtr = 1 To Me.BoardTypes.Count
-                            If Me.BoardTypes(nCtr).BoardID = sFields(2) Then
+                            If Me.BoardTypes(nCtr).BoardID = sFields(RecordFields.eBoardID) Then
                                 bBoardFile = True
                                 Exit For
                             End If
@@ -222,75 +219,75 @@ Partial Friend Class SOLRAZOFile
                             ' There is no component check, so a via needs only its board to exist.
                             ' It is stored with the same argument layout as a pin.
                             Me.BoardTypes.Item(nCtr).Vias.Add _
-                            (sFields(19) _
-                            , sFields(5) _
-                            , sFields(15) _
-                            , sFields(16) _
-                            , sFields(20) _
-                            , sFields(21) _
-                            , sFields(NumberOfColumnInBoard) _
-                            , sFields(23) _
-                            , sFields(24) _
-                            , sFields(25) _
-                            , sFields(26) _
-                            , sFields(27) _
-                            , sFields(28) _
-                            , sFields(29) _
-                            , sFields(NumberOfColumnInPin) _
-                            , sFields(31) _
-                            , sFields(32) _
-                            , sFields(33) _
-                            , sFields(3) _
+                            (sFields(RecordFields.ePinNumber) _
+                            , sFields(RecordFields.eGeometryName) _
+                            , sFields(RecordFields.eRotation) _
+                            , sFields(RecordFields.eComponentside) _
+                            , sFields(RecordFields.ePinName) _
+                            , sFields(RecordFields.ePinAccessSurface) _
+                            , sFields(RecordFields.eNetName) _
+                            , sFields(RecordFields.eNetPotential) _
+                            , sFields(RecordFields.ePinFunction) _
+                            , sFields(RecordFields.ePinDirection) _
+                            , sFields(RecordFields.ePinX) _
+                            , sFields(RecordFields.ePinY) _
+                            , sFields(RecordFields.ePadX) _
+                            , sFields(RecordFields.ePadY) _
+                            , sFields(RecordFields.ePadShape) _
+                            , sFields(RecordFields.ePinTechnology) _
+                            , sFields(RecordFields.eDrillSize) _
+                            , sFields(RecordFields.eComment) _
+                            , sFields(RecordFields.eRefDes) _
                             , "" _
                             )
                             ' Via nets go into the same scNets list as pin nets.
-                            If sFields(NumberOfColumnInBoard) <> "" Then
-                                If Me.scNets.Contains(sFields(NumberOfColumnInBoard)) = False Then
-                                    scNets.Add(sFields(NumberOfColumnInBoard), sFields(NumberOfColumnInBoard))
+                            If sFields(RecordFields.eNetName) <> "" Then
+                                If Me.scNets.Contains(sFields(RecordFields.eNetName)) = False Then
+                                    scNets.Add(sFields(RecordFields.eNetName), sFields(RecordFields.eNetName))
                                 End If
                             End If
                         End If
                         ' Vias share the alignment flags with the other record kinds and, like
                         ' pins, read the point from fields 26 and 27.
                         If m_TopAlign1Set = False Then
-                            If sFields(33) = "TopAlign1" Then
-                                ExportTopAlign1RefDes = sFields(3)
-                                ExportTopAlign1Pin = sFields(19)
-                                ExportTopAlign1X = GetStringValue(sFields(26))
-                                ExportTopAlign1Y = GetStringValue(sFields(27))
+                            If sFields(RecordFields.eComment) = "TopAlign1" Then
+                                ExportTopAlign1RefDes = sFields(RecordFields.eRefDes)
+                                ExportTopAlign1Pin = sFields(RecordFields.ePinNumber)
+                                ExportTopAlign1X = GetStringValue(sFields(RecordFields.ePinX))
+                                ExportTopAlign1Y = GetStringValue(sFields(RecordFields.ePinY))
                                 m_TopAlign1Set = True
                             End If
                         End If
                         If m_TopAlign2Set = False Then
-                            If sFields(33) = "TopAlign2" Then
-                                ExportTopAlign2RefDes = sFields(3)
-                                ExportTopAlign2Pin = sFields(19)
-                                ExportTopAlign2X = GetStringValue(sFields(26))
-                                ExportTopAlign2Y = GetStringValue(sFields(27))
+                            If sFields(RecordFields.eComment) = "TopAlign2" Then
+                                ExportTopAlign2RefDes = sFields(RecordFields.eRefDes)
+                                ExportTopAlign2Pin = sFields(RecordFields.ePinNumber)
+                                ExportTopAlign2X = GetStringValue(sFields(RecordFields.ePinX))
+                                ExportTopAlign2Y = GetStringValue(sFields(RecordFields.ePinY))
                                 m_TopAlign2Set = True
                             End If
                         End If
                         If m_BottomAlign1Set = False Then
-                            If sFields(33) = "BottomAlign1" Then
-                                ExportBottomAlign1RefDes = sFields(3)
-                                ExportBottomAlign1Pin = sFields(19)
-                                ExportBottomAlign1X = GetStringValue(sFields(26))
-                                ExportBottomAlign1Y = GetStringValue(sFields(27))
+                            If sFields(RecordFields.eComment) = "BottomAlign1" Then
+                                ExportBottomAlign1RefDes = sFields(RecordFields.eRefDes)
+                                ExportBottomAlign1Pin = sFields(RecordFields.ePinNumber)
+                                ExportBottomAlign1X = GetStringValue(sFields(RecordFields.ePinX))
+                                ExportBottomAlign1Y = GetStringValue(sFields(RecordFields.ePinY))
                                 m_BottomAlign1Set = True
                             End If
                         End If
                         If m_BottomAlign2Set = False Then
-                            If sFields(33) = "BottomAlign2" Then
-                                ExportBottomAlign2RefDes = sFields(3)
-                                ExportBottomAlign2Pin = sFields(19)
-                                ExportBottomAlign2X = GetStringValue(sFields(26))
-                                ExportBottomAlign2Y = GetStringValue(sFields(27))
+                            If sFields(RecordFields.eComment) = "BottomAlign2" Then
+                                ExportBottomAlign2RefDes = sFields(RecordFields.eRefDes)
+                                ExportBottomAlign2Pin = sFields(RecordFields.ePinNumber)
+                                ExportBottomAlign2X = GetStringValue(sFields(RecordFields.ePinX))
+                                ExportBottomAlign2Y = GetStringValue(sFields(RecordFields.ePinY))
                                 m_BottomAlign2Set = True
                             End If
                         End If
                         ' Same negative-coordinate check as for pins, done after the via has been
                         ' stored.
-                        If GetStringValue(sFields(26)) < 0 Or GetStringValue(sFields(27)) < 0 Then
+                        If GetStringValue(sFields(RecordFields.ePinX)) < 0 Or GetStringValue(sFields(RecordFields.ePinY)) < 0 Then
                             bPreScanLine = False
                         End If
                     Case "COMP"
@@ -301,8 +298,8 @@ Partial Friend Class SOLRAZOFile
                         ' component is added, "0.4" gives 0 and it is skipped, and "0.5" also
                         ' gives 0 because CInt rounds halves to even.
                         For nCtr = 1 To Me.BoardTypes.Count
-                            If Me.BoardTypes(nCtr).BoardID = sFields(2) Then
-                                If CInt(Val(sFields(12))) > 0 Then
+                            If Me.BoardTypes(nCtr).BoardID = sFields(RecordFields.eBoardID) Then
+                                If CInt(Val(sFields(RecordFields.eNumberOfPins))) > 0 Then
                                     bBoardFile = True
                                     Exit For
                                 End If
@@ -320,40 +317,40 @@ Partial Friend Class SOLRAZOFile
                             Dim objNewComponent As SOLRAZOComponent = _
                             Me.BoardTypes.Item(nCtr).Components.Add _
                             (newComponent _
-                            , sFields(3) _
-                            , sFields(4) _
-                            , sFields(5) _
-                            , sFields(6) _
-                            , sFields(7) _
-                            , sFields(8) _
-                            , sFields(9) _
-                            , sFields(10) _
-                            , sFields(11) _
-                            , sFields(12) _
-                            , sFields(13) _
-                            , sFields(14) _
-                            , sFields(15) _
-                            , sFields(16) _
-                            , sFields(17) _
-                            , sFields(18) _
-                            , sFields(33) _
-                            , Me.BoardTypes(nCtr).BoardID & sFields(3) _
+                            , sFields(RecordFields.eRefDes) _
+                            , sFields(RecordFields.eComponentType) _
+                            , sFields(RecordFields.eGeometryName) _
+                            , sFields(RecordFields.ePartNumber) _
+                            , sFields(RecordFields.eBoundaryScan) _
+                            , sFields(RecordFields.eComponentPackage) _
+                            , sFields(RecordFields.eComponentValue) _
+                            , sFields(RecordFields.eComponentPTol) _
+                            , sFields(RecordFields.eComponentNTol) _
+                            , sFields(RecordFields.eNumberOfPins) _
+                            , sFields(RecordFields.eCenterX) _
+                            , sFields(RecordFields.eCenterY) _
+                            , sFields(RecordFields.eRotation) _
+                            , sFields(RecordFields.eComponentside) _
+                            , sFields(RecordFields.eComponentHeight) _
+                            , sFields(RecordFields.eComponentTest) _
+                            , sFields(RecordFields.eComment) _
+                            , Me.BoardTypes(nCtr).BoardID & sFields(RecordFields.eRefDes) _
                             )
                         End If
                     Case "BOARD"
                         'board record
-                        ResultsObject.Items.Add("BOARD: " & sFields(2) & " : " & sFields(3))
+                        ResultsObject.Items.Add("BOARD: " & sFields(RecordFields.eBoardID) & " : " & sFields(RecordFields.eRefDes))
                         ResultsObject.SelectedIndex = ResultsObject.Items.Count - 1
                         BoardRecordCount = BoardRecordCount + 1
                         'assign values to BoardID and Revision
-                        Me.Boards.Add(GetStringValue(sFields(13)) _
-                        , sFields(2) _
-                        , sFields(3) _
-                        , GetStringValue(sFields(14)) _
-                        , GetStringValue(sFields(15)) _
-                        , sFields(16) _
-                        , GetStringValue(sFields(28)) _
-                        , GetStringValue(sFields(29)) _
+                        Me.Boards.Add(GetStringValue(sFields(RecordFields.eCenterX)) _
+                        , sFields(RecordFields.eBoardID) _
+                        , sFields(RecordFields.eRefDes) _
+                        , GetStringValue(sFields(RecordFields.eCenterY)) _
+                        , GetStringValue(sFields(RecordFields.eRotation)) _
+                        , sFields(RecordFields.eComponentside) _
+                        , GetStringValue(sFields(RecordFields.ePadX)) _
+                        , GetStringValue(sFields(RecordFields.ePadY)) _
                         , "" _
                         )
                         'added for miscellaneous files where no panel info then sets Panel size to board
@@ -374,13 +371,13 @@ Partial Friend Class SOLRAZOFile
                         ' with its own empty Components, Vias, TestPoints, Probes, Fiducials and
                         ' Holes collections.
                         For nCtr = 1 To Me.BoardTypes.Count
-                            If Me.BoardTypes(nCtr).BoardID = sFields(2) Then
+                            If Me.BoardTypes(nCtr).BoardID = sFields(RecordFields.eBoardID) Then
                                 bBoardFile = True
                                 Exit For
                             End If
                         Next
                         If bBoardFile = False Then
-                            Me.BoardTypes.Add(sFields(2) _
+                            Me.BoardTypes.Add(sFields(RecordFields.eBoardID) _
                             , New Components _
                             , New Vias _
                             , New TestPoints _
@@ -400,7 +397,7 @@ Partial Friend Class SOLRAZOFile
                         TestPointRecordCount = TestPointRecordCount + 1
                         TotalFeatures = TotalFeatures + 1
                         For nCtr = 1 To Me.BoardTypes.Count
-                            If Me.BoardTypes(nCtr).BoardID = sFields(2) Then
+                            If Me.BoardTypes(nCtr).BoardID = sFields(RecordFields.eBoardID) Then
                                 bBoardFile = True
                                 Exit For
                             End If
@@ -409,31 +406,31 @@ Partial Friend Class SOLRAZOFile
                             ' A test point needs only its board, not a component, and it uses the
                             ' same argument layout as a pin.
                             Me.BoardTypes.Item(nCtr).TestPoints.Add _
-                            (sFields(19) _
-                            , sFields(5) _
-                            , sFields(15) _
-                            , sFields(16) _
-                            , sFields(20) _
-                            , sFields(21) _
-                            , sFields(NumberOfColumnInBoard) _
-                            , sFields(23) _
-                            , sFields(24) _
-                            , sFields(25) _
-                            , sFields(26) _
-                            , sFields(27) _
-                            , sFields(28) _
-                            , sFields(29) _
-                            , sFields(NumberOfColumnInPin) _
-                            , sFields(31) _
-                            , sFields(32) _
-                            , sFields(33) _
-                            , sFields(3) _
+                            (sFields(RecordFields.ePinNumber) _
+                            , sFields(RecordFields.eGeometryName) _
+                            , sFields(RecordFields.eRotation) _
+                            , sFields(RecordFields.eComponentside) _
+                            , sFields(RecordFields.ePinName) _
+                            , sFields(RecordFields.ePinAccessSurface) _
+                            , sFields(RecordFields.eNetName) _
+                            , sFields(RecordFields.eNetPotential) _
+                            , sFields(RecordFields.ePinFunction) _
+                            , sFields(RecordFields.ePinDirection) _
+                            , sFields(RecordFields.ePinX) _
+                            , sFields(RecordFields.ePinY) _
+                            , sFields(RecordFields.ePadX) _
+                            , sFields(RecordFields.ePadY) _
+                            , sFields(RecordFields.ePadShape) _
+                            , sFields(RecordFields.ePinTechnology) _
+                            , sFields(RecordFields.eDrillSize) _
+                            , sFields(RecordFields.eComment) _
+                            , sFields(RecordFields.eRefDes) _
                             , "" _
                             )
                             ' Test point nets go into scNets like pin and via nets.
-                            If sFields(NumberOfColumnInBoard) <> "" Then
-                                If Me.scNets.Contains(sFields(NumberOfColumnInBoard)) = False Then
-                                    scNets.Add(sFields(NumberOfColumnInBoard), sFields(NumberOfColumnInBoard))
+                            If sFields(RecordFields.eNetName) <> "" Then
+                                If Me.scNets.Contains(sFields(RecordFields.eNetName)) = False Then
+                                    scNets.Add(sFields(RecordFields.eNetName), sFields(RecordFields.eNetName))
                                 End If
                             End If
                         End If
@@ -441,47 +438,47 @@ Partial Friend Class SOLRAZOFile
                         ' which Val returns 0, falls back to fields 26 and 27. For example, field
                         ' 13 "0" with field 26 "12.5" gives dx = 12.5, while field 13 "3" gives dx
                         ' = 3 whatever field 26 holds.
-                        dx = Val(sFields(13))
+                        dx = Val(sFields(RecordFields.eCenterX))
                         If dx = 0 Then
-                            dx = Val(sFields(26))
+                            dx = Val(sFields(RecordFields.ePinX))
                         End If
-                        dy = Val(sFields(14))
+                        dy = Val(sFields(RecordFields.eCenterY))
                         If dy = 0 Then
-                            dy = Val(sFields(27))
+                            dy = Val(sFields(RecordFields.ePinY))
                         End If
                         ' The alignment point here is dx, dy, rather than fields 26 and 27 as in
                         ' the PIN and VIA cases.
                         If m_TopAlign1Set = False Then
-                            If sFields(33) = "TopAlign1" Then
-                                ExportTopAlign1RefDes = sFields(3)
-                                ExportTopAlign1Pin = sFields(19)
+                            If sFields(RecordFields.eComment) = "TopAlign1" Then
+                                ExportTopAlign1RefDes = sFields(RecordFields.eRefDes)
+                                ExportTopAlign1Pin = sFields(RecordFields.ePinNumber)
                                 ExportTopAlign1X = dx
                                 ExportTopAlign1Y = dy
                                 m_TopAlign1Set = True
                             End If
                         End If
                         If m_TopAlign2Set = False Then
-                            If sFields(33) = "TopAlign2" Then
-                                ExportTopAlign2RefDes = sFields(3)
-                                ExportTopAlign2Pin = sFields(19)
+                            If sFields(RecordFields.eComment) = "TopAlign2" Then
+                                ExportTopAlign2RefDes = sFields(RecordFields.eRefDes)
+                                ExportTopAlign2Pin = sFields(RecordFields.ePinNumber)
                                 ExportTopAlign2X = dx
                                 ExportTopAlign2Y = dy
                                 m_TopAlign2Set = True
                             End If
                         End If
                         If m_BottomAlign1Set = False Then
-                            If sFields(33) = "BottomAlign1" Then
-                                ExportBottomAlign1RefDes = sFields(3)
-                                ExportBottomAlign1Pin = sFields(19)
+                            If sFields(RecordFields.eComment) = "BottomAlign1" Then
+                                ExportBottomAlign1RefDes = sFields(RecordFields.eRefDes)
+                                ExportBottomAlign1Pin = sFields(RecordFields.ePinNumber)
                                 ExportBottomAlign1X = dx
                                 ExportBottomAlign1Y = dy
                                 m_BottomAlign1Set = True
                             End If
                         End If
                         If m_BottomAlign2Set = False Then
-                            If sFields(33) = "BottomAlign2" Then
-                                ExportBottomAlign2RefDes = sFields(3)
-                                ExportBottomAlign2Pin = sFields(19)
+                            If sFields(RecordFields.eComment) = "BottomAlign2" Then
+                                ExportBottomAlign2RefDes = sFields(RecordFields.eRefDes)
+                                ExportBottomAlign2Pin = sFields(RecordFields.ePinNumber)
                                 ExportBottomAlign2X = dx
                                 ExportBottomAlign2Y = dy
                                 m_BottomAlign2Set = True
@@ -495,7 +492,7 @@ Partial Friend Class SOLRAZOFile
                     Case "FIDUCIAL"
                         FiducialRecordCount = FiducialRecordCount + 1
                         For nCtr = 1 To Me.BoardTypes.Count
-                            If Me.BoardTypes(nCtr).BoardID = sFields(2) Then
+                            If Me.BoardTypes(nCtr).BoardID = sFields(RecordFields.eBoardID) Then
                                 bBoardFile = True
                                 Exit For
                             End If
@@ -505,76 +502,76 @@ Partial Friend Class SOLRAZOFile
                         ' to scNets.
                         If bBoardFile = True Then
                             Me.BoardTypes.Item(nCtr).Fiducials.Add _
-                            (sFields(19) _
-                            , sFields(5) _
-                            , sFields(15) _
-                            , sFields(16) _
-                            , sFields(20) _
-                            , sFields(21) _
-                            , sFields(NumberOfColumnInBoard) _
-                            , sFields(23) _
-                            , sFields(24) _
-                            , sFields(25) _
-                            , sFields(26) _
-                            , sFields(27) _
-                            , sFields(28) _
-                            , sFields(29) _
-                            , sFields(NumberOfColumnInPin) _
-                            , sFields(31) _
-                            , sFields(32) _
-                            , sFields(33) _
-                            , sFields(3) _
+                            (sFields(RecordFields.ePinNumber) _
+                            , sFields(RecordFields.eGeometryName) _
+                            , sFields(RecordFields.eRotation) _
+                            , sFields(RecordFields.eComponentside) _
+                            , sFields(RecordFields.ePinName) _
+                            , sFields(RecordFields.ePinAccessSurface) _
+                            , sFields(RecordFields.eNetName) _
+                            , sFields(RecordFields.eNetPotential) _
+                            , sFields(RecordFields.ePinFunction) _
+                            , sFields(RecordFields.ePinDirection) _
+                            , sFields(RecordFields.ePinX) _
+                            , sFields(RecordFields.ePinY) _
+                            , sFields(RecordFields.ePadX) _
+                            , sFields(RecordFields.ePadY) _
+                            , sFields(RecordFields.ePadShape) _
+                            , sFields(RecordFields.ePinTechnology) _
+                            , sFields(RecordFields.eDrillSize) _
+                            , sFields(RecordFields.eComment) _
+                            , sFields(RecordFields.eRefDes) _
                             , "" _
                             )
                         Else
                             ' PanelFiducials gets exactly the same arguments as a board's
                             ' Fiducials collection.
                             Me.PanelFiducials.Add _
-                            (sFields(19) _
-                            , sFields(5) _
-                            , sFields(15) _
-                            , sFields(16) _
-                            , sFields(20) _
-                            , sFields(21) _
-                            , sFields(NumberOfColumnInBoard) _
-                            , sFields(23) _
-                            , sFields(24) _
-                            , sFields(25) _
-                            , sFields(26) _
-                            , sFields(27) _
-                            , sFields(28) _
-                            , sFields(29) _
-                            , sFields(NumberOfColumnInPin) _
-                            , sFields(31) _
-                            , sFields(32) _
-                            , sFields(33) _
-                            , sFields(3) _
+                            (sFields(RecordFields.ePinNumber) _
+                            , sFields(RecordFields.eGeometryName) _
+                            , sFields(RecordFields.eRotation) _
+                            , sFields(RecordFields.eComponentside) _
+                            , sFields(RecordFields.ePinName) _
+                            , sFields(RecordFields.ePinAccessSurface) _
+                            , sFields(RecordFields.eNetName) _
+                            , sFields(RecordFields.eNetPotential) _
+                            , sFields(RecordFields.ePinFunction) _
+                            , sFields(RecordFields.ePinDirection) _
+                            , sFields(RecordFields.ePinX) _
+                            , sFields(RecordFields.ePinY) _
+                            , sFields(RecordFields.ePadX) _
+                            , sFields(RecordFields.ePadY) _
+                            , sFields(RecordFields.ePadShape) _
+                            , sFields(RecordFields.ePinTechnology) _
+                            , sFields(RecordFields.eDrillSize) _
+                            , sFields(RecordFields.eComment) _
+                            , sFields(RecordFields.eRefDes) _
                             , "" _
                             )
                         End If
                         ' Same coordinate fallback as for test points: fields 13 and 14 first,
                         ' then 26 and 27 when those read as zero.
-                        dx = Val(sFields(13))
+                        dx = Val(sFields(RecordFields.eCenterX))
                         If dx = 0 Then
-                            dx = Val(sFields(26))
+                            dx = Val(sFields(RecordFields.ePinX))
                         End If
-                        dy = Val(sFields(14))
+                        dy = Val(sFields(RecordFields.eCenterY))
                         If dy = 0 Then
-                            dy = Val(sFields(27))
+                            dy = Val(sFields(RecordFields.ePinY))
                         End If
                         If m_TopAlign1Set = False Then
-                            If sFields(33) = "TopAlign1" Then
-                                ExportTopAlign1RefDes = sFields(3)
-                                ExportTopAlign1Pin = sFields(19)
+                            If sFields(RecordFields.eComment) = "TopAlign1" Then
+                                ExportTopAlign1RefDes = sFields(RecordFields.eRefDes)
+                                ExportTopAlign1Pin = sFields(RecordFields.ePinNumber)
                                 ExportTopAlign1X = dx
                                 ExportTopAlign1Y = dy
                                 m_TopAlign1Set = True
                             End If
                         End If
                         If m_TopAlign2Set = False Then
-                            If sFields(33) = "TopAlign2" Then
-                                ExportTopAlign2RefDes = sFields(3)
-                                ExportTopAlign2Pin = sFields(19)
+                            If sFields(RecordFields.eComment) = "TopAlign2" Then
+                                ExportTopAlign2RefDes = sFields(RecordFields.eRefDes)
+                                ExportTopAlign2Pin = sFields(RecordFields.ePinNumber)
                                 ExportTopAlign2X = dx
                                 ExportTopAlign2Y = dy
                                 m_TopAlign2Set = True
@@ -582,17 +579,17 @@ Partial Friend Class SOLRAZOFile
                         End If
                         ' Written as one AndAlso condition, this behaves the same as the nested
                         ' checks around it.
-                        If sFields(33) = "BottomAlign1" AndAlso m_BottomAlign1Set = False Then
-                            ExportBottomAlign1RefDes = sFields(3)
-                            ExportBottomAlign1Pin = sFields(19)
+                        If sFields(RecordFields.eComment) = "BottomAlign1" AndAlso m_BottomAlign1Set = False Then
+                            ExportBottomAlign1RefDes = sFields(RecordFields.eRefDes)
+                            ExportBottomAlign1Pin = sFields(RecordFields.ePinNumber)
                             ExportBottomAlign1X = dx
                             ExportBottomAlign1Y = dy
                             m_BottomAlign1Set = True
                         End If
                         If m_BottomAlign2Set = False Then
-                            If sFields(33) = "BottomAlign2" Then
-                                ExportBottomAlign2RefDes = sFields(3)
-                                ExportBottomAlign2Pin = sFields(19)
+                            If sFields(RecordFields.eComment) = "BottomAlign2" Then
+                                ExportBottomAlign2RefDes = sFields(RecordFields.eRefDes)
+                                ExportBottomAlign2Pin = sFields(RecordFields.ePinNumber)
                                 ExportBottomAlign2X = dx
                                 ExportBottomAlign2Y = dy
                                 m_BottomAlign2Set = True
@@ -605,63 +602,63 @@ Partial Friend Class SOLRAZOFile
                         ' Probes add to ProbeRecordCount only and never set alignment references.
                         ProbeRecordCount = ProbeRecordCount + 1
                         For nCtr = 1 To Me.BoardTypes.Count
-                            If Me.BoardTypes(nCtr).BoardID = sFields(2) Then
+                            If Me.BoardTypes(nCtr).BoardID = sFields(RecordFields.eBoardID) Then
                                 bBoardFile = True
                                 Exit For
                             End If
                         Next
                         'if probe x and y value are 0 then don't add to probes
-                        If GetStringValue(sFields(26)) = 0 And GetStringValue(sFields(27)) = 0 Then
+                        If GetStringValue(sFields(RecordFields.ePinX)) = 0 And GetStringValue(sFields(RecordFields.ePinY)) = 0 Then
                             bBoardFile = False
                         End If
                         If bBoardFile = True Then
                             Me.BoardTypes.Item(nCtr).Probes.Add _
-                            (sFields(19) _
-                            , sFields(5) _
-                            , sFields(15) _
-                            , sFields(16) _
-                            , sFields(20) _
-                            , sFields(21) _
-                            , sFields(NumberOfColumnInBoard) _
-                            , sFields(23) _
-                            , sFields(24) _
-                            , sFields(25) _
-                            , sFields(26) _
-                            , sFields(27) _
-                            , sFields(28) _
-                            , sFields(29) _
-                            , sFields(NumberOfColumnInPin) _
-                            , sFields(31) _
-                            , sFields(32) _
-                            , sFields(33) _
-                            , sFields(3) _
+                            (sFields(RecordFields.ePinNumber) _
+                            , sFields(RecordFields.eGeometryName) _
+                            , sFields(RecordFields.eRotation) _
+                            , sFields(RecordFields.eComponentside) _
+                            , sFields(RecordFields.ePinName) _
+                            , sFields(RecordFields.ePinAccessSurface) _
+                            , sFields(RecordFields.eNetName) _
+                            , sFields(RecordFields.eNetPotential) _
+                            , sFields(RecordFields.ePinFunction) _
+                            , sFields(RecordFields.ePinDirection) _
+                            , sFields(RecordFields.ePinX) _
+                            , sFields(RecordFields.ePinY) _
+                            , sFields(RecordFields.ePadX) _
+                            , sFields(RecordFields.ePadY) _
+                            , sFields(RecordFields.ePadShape) _
+                            , sFields(RecordFields.ePinTechnology) _
+                            , sFields(RecordFields.eDrillSize) _
+                            , sFields(RecordFields.eComment) _
+                            , sFields(RecordFields.eRefDes) _
                             , "" _
                             )
                             ' Probe nets go into scNets like pin, via and test point nets. Holes
                             ' and fiducials add none.
-                            If sFields(NumberOfColumnInBoard) <> "" Then
-                                If Me.scNets.Contains(sFields(NumberOfColumnInBoard)) = False Then
-                                    scNets.Add(sFields(NumberOfColumnInBoard), sFields(NumberOfColumnInBoard))
+                            If sFields(RecordFields.eNetName) <> "" Then
+                                If Me.scNets.Contains(sFields(RecordFields.eNetName)) = False Then
+                                    scNets.Add(sFields(RecordFields.eNetName), sFields(RecordFields.eNetName))
                                 End If
                             End If
                         End If
                         ' Same negative check as for pins, applied whether or not the probe was
                         ' stored.
-                        If GetStringValue(sFields(26)) < 0 Or GetStringValue(sFields(27)) < 0 Then
+                        If GetStringValue(sFields(RecordFields.ePinX)) < 0 Or GetStringValue(sFields(RecordFields.ePinY)) < 0 Then
                             bPreScanLine = False
                         End If
                     Case "HOLE"
                         ' The Align1 and Align2 tags store the hole's designator with no once-only
                         ' flag, so the last such hole in the file wins. Holes update no record
                         ' counter.
-                        If sFields(33) = "Align1" Then
-                            AlignPin1 = sFields(3)
+                        If sFields(RecordFields.eComment) = "Align1" Then
+                            AlignPin1 = sFields(RecordFields.eRefDes)
                         End If
-                        If sFields(33) = "Align2" Then
-                            AlignPin2 = sFields(3)
+                        If sFields(RecordFields.eComment) = "Align2" Then
+                            AlignPin2 = sFields(RecordFields.eRefDes)
                         End If
                         For nCtr = 1 To Me.BoardTypes.Count
-                            If Me.BoardTypes(nCtr).BoardID = sFields(2) Then
+                            If Me.BoardTypes(nCtr).BoardID = sFields(RecordFields.eBoardID) Then
                                 bBoardFile = True
                                 Exit For
                             End If
@@ -670,96 +667,96 @@ Partial Friend Class SOLRAZOFile
                             ' Holes pass an empty string where the other record kinds pass field
                             ' 33, so the tag is not kept on the stored hole.
                             Me.BoardTypes.Item(nCtr).Holes.Add _
-                            (sFields(19) _
-                            , sFields(5) _
-                            , sFields(15) _
-                            , sFields(16) _
-                            , sFields(20) _
-                            , sFields(21) _
-                            , sFields(NumberOfColumnInBoard) _
-                            , sFields(23) _
-                            , sFields(24) _
-                            , sFields(25) _
-                            , sFields(26) _
-                            , sFields(27) _
-                            , sFields(28) _
-                            , sFields(29) _
-                            , sFields(NumberOfColumnInPin) _
-                            , sFields(31) _
-                            , sFields(32) _
+                            (sFields(RecordFields.ePinNumber) _
+                            , sFields(RecordFields.eGeometryName) _
+                            , sFields(RecordFields.eRotation) _
+                            , sFields(RecordFields.eComponentside) _
+                            , sFields(RecordFields.ePinName) _
+                            , sFields(RecordFields.ePinAccessSurface) _
+                            , sFields(RecordFields.eNetName) _
+                            , sFields(RecordFields.eNetPotential) _
+                            , sFields(RecordFields.ePinFunction) _
+                            , sFields(RecordFields.ePinDirection) _
+                            , sFields(RecordFields.ePinX) _
+                            , sFields(RecordFields.ePinY) _
+                            , sFields(RecordFields.ePadX) _
+                            , sFields(RecordFields.ePadY) _
+                            , sFields(RecordFields.ePadShape) _
+                            , sFields(RecordFields.ePinTechnology) _
+                            , sFields(RecordFields.eDrillSize) _
                             , "" _
-                            , sFields(3) _
+                            , sFields(RecordFields.eRefDes) _
                             , "" _
                             )
                         Else
                             ' A hole on no known board goes to PanelHoles with the same arguments,
                             ' including the empty string in place of field 33.
                             Me.PanelHoles.Add _
-                            (sFields(19) _
-                            , sFields(5) _
-                            , sFields(15) _
-                            , sFields(16) _
-                            , sFields(20) _
-                            , sFields(21) _
-                            , sFields(NumberOfColumnInBoard) _
-                            , sFields(23) _
-                            , sFields(24) _
-                            , sFields(25) _
-                            , sFields(26) _
-                            , sFields(27) _
-                            , sFields(28) _
-                            , sFields(29) _
-                            , sFields(NumberOfColumnInPin) _
-                            , sFields(31) _
-                            , sFields(32) _
+                            (sFields(RecordFields.ePinNumber) _
+                            , sFields(RecordFields.eGeometryName) _
+                            , sFields(RecordFields.eRotation) _
+                            , sFields(RecordFields.eComponentside) _
+                            , sFields(RecordFields.ePinName) _
+                            , sFields(RecordFields.ePinAccessSurface) _
+                            , sFields(RecordFields.eNetName) _
+                            , sFields(RecordFields.eNetPotential) _
+                            , sFields(RecordFields.ePinFunction) _
+                            , sFields(RecordFields.ePinDirection) _
+                            , sFields(RecordFields.ePinX) _
+                            , sFields(RecordFields.ePinY) _
+                            , sFields(RecordFields.ePadX) _
+                            , sFields(RecordFields.ePadY) _
+                            , sFields(RecordFields.ePadShape) _
+                            , sFields(RecordFields.ePinTechnology) _
+                            , sFields(RecordFields.eDrillSize) _
                             , "" _
-                            , sFields(3) _
+                            , sFields(RecordFields.eRefDes) _
                             , "" _
                             )
                         End If
                         ' Same fallback from fields 13 and 14 to 26 and 27, which feeds both the
                         ' alignment references and the negative check.
-                        dx = Val(sFields(13))
+                        dx = Val(sFields(RecordFields.eCenterX))
                         If dx = 0 Then
-                            dx = Val(sFields(26))
+                            dx = Val(sFields(RecordFields.ePinX))
                         End If
-                        dy = Val(sFields(14))
+                        dy = Val(sFields(RecordFields.eCenterY))
                         If dy = 0 Then
-                            dy = Val(sFields(27))
+                            dy = Val(sFields(RecordFields.ePinY))
                         End If
                         ' A hole tagged TopAlign1 and so on also sets the shared Export alignment
                         ' values, separately from AlignPin1 and AlignPin2 above.
                         If m_TopAlign1Set = False Then
-                            If sFields(33) = "TopAlign1" Then
-                                ExportTopAlign1RefDes = sFields(3)
-                                ExportTopAlign1Pin = sFields(19)
+                            If sFields(RecordFields.eComment) = "TopAlign1" Then
+                                ExportTopAlign1RefDes = sFields(RecordFields.eRefDes)
+                                ExportTopAlign1Pin = sFields(RecordFields.ePinNumber)
                                 ExportTopAlign1X = dx
                                 ExportTopAlign1Y = dy
                                 m_TopAlign1Set = True
                             End If
                         End If
                         If m_TopAlign2Set = False Then
-                            If sFields(33) = "TopAlign2" Then
-                                ExportTopAlign2RefDes = sFields(3)
-                                ExportTopAlign2Pin = sFields(19)
+                            If sFields(RecordFields.eComment) = "TopAlign2" Then
+                                ExportTopAlign2RefDes = sFields(RecordFields.eRefDes)
+                                ExportTopAlign2Pin = sFields(RecordFields.ePinNumber)
                                 ExportTopAlign2X = dx
                                 ExportTopAlign2Y = dy
                                 m_TopAlign2Set = True
                             End If
                         End If
                         If m_BottomAlign1Set = False Then
-                            If sFields(33) = "BottomAlign1" Then
-                                ExportBottomAlign1RefDes = sFields(3)
-                                ExportBottomAlign1Pin = sFields(19)
+                            If sFields(RecordFields.eComment) = "BottomAlign1" Then
+                                ExportBottomAlign1RefDes = sFields(RecordFields.eRefDes)
+                                ExportBottomAlign1Pin = sFields(RecordFields.ePinNumber)
                                 ExportBottomAlign1X = dx
                                 ExportBottomAlign1Y = dy
                                 m_BottomAlign1Set = True
                             End If
                         End If
                         If m_BottomAlign2Set = False Then
-                            If sFields(33) = "BottomAlign2" Then
-                                ExportBottomAlign2RefDes = sFields(3)
-                                ExportBottomAlign2Pin = sFields(19)
+                            If sFields(RecordFields.eComment) = "BottomAlign2" Then
+                                ExportBottomAlign2RefDes = sFields(RecordFields.eRefDes)
+                                ExportBottomAlign2Pin = sFields(RecordFields.ePinNumber)
                                 ExportBottomAlign2X = dx
                                 ExportBottomAlign2Y = dy
                                 m_BottomAlign2Set = True
