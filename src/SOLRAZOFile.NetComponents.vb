@@ -176,7 +176,7 @@ Partial Friend Class SOLRAZOFile
                 ' Defaults when nothing is stored: size index 0, "Recheck", 3 and False. Indexes 0
                 ' and 1 stay unset because they are never read.
                 ReDim sOptionValues(5)
-                sOptionValues(2) = CStr(0)
+                sOptionValues(2) = "0"
                 sOptionValues(3) = "Recheck"
                 sOptionValues(4) = "3"
                 sOptionValues(5) = "False"

@@ -1117,8 +1117,8 @@ ErrHandler:
         Dim dblBSquared As Double
         Dim dblCurrentXLoc As Double
         Dim dblCurrentYLoc As Double
-        Dim lPReviousXLoc As Double
-        Dim lPReviousYLoc As Double
+        Dim lPreviousXLoc As Double
+        Dim lPreviousYLoc As Double
         ' Counts the passes on one side; its value at each pass is the sequence number given to
         ' that pass's chosen net.
         Dim lOptCount As Integer
@@ -1128,8 +1128,8 @@ ErrHandler:
         Dim lpTempNet As SOLRAZONet
 
         ' The first tie-break on the top side measures from the origin.
-        lPReviousXLoc = 0
-        lPReviousYLoc = 0
+        lPreviousXLoc = 0
+        lPreviousYLoc = 0
         lOptCount = 0
 
         ' The outer loop runs once for each top net, so there are as many passes as nets. Each
@@ -1166,7 +1166,7 @@ ErrHandler:
                     dblCurrentYLoc = lpTempNet.YLocation
                     ' A is measured from the last accepted point and B from the origin, both taken
                     ' from DistancePointToPoint.
-                    dblA = DistancePointToPoint(lPReviousXLoc, lPReviousYLoc, dblCurrentXLoc, dblCurrentYLoc)
+                    dblA = DistancePointToPoint(lPreviousXLoc, lPreviousYLoc, dblCurrentXLoc, dblCurrentYLoc)
                     dblB = DistancePointToPoint(0, 0, dblCurrentXLoc, dblCurrentYLoc)
                     ' The smallest B wins, and the previous point moves to each newly accepted
                     ' net.
@@ -1174,16 +1174,16 @@ ErrHandler:
                         dblASquared = dblA
                         dblBSquared = dblB
                         pTNet = lpTempNet
-                        lPReviousXLoc = dblCurrentXLoc
-                        lPReviousYLoc = dblCurrentYLoc
+                        lPreviousXLoc = dblCurrentXLoc
+                        lPreviousYLoc = dblCurrentYLoc
                     ElseIf dblB = dblBSquared Then
                         ' For equal B values, the smaller A keeps or replaces the current choice.
                         If dblA < dblASquared Then
                             dblASquared = dblA
                             dblBSquared = dblB
                             pTNet = lpTempNet
-                            lPReviousXLoc = dblCurrentXLoc
-                            lPReviousYLoc = dblCurrentYLoc
+                            lPreviousXLoc = dblCurrentXLoc
+                            lPreviousYLoc = dblCurrentYLoc
                         End If
                     End If
                 End If
@@ -1195,8 +1195,8 @@ ErrHandler:
 
         ' Bottom nets restart from the origin and from count 0, so their sequence numbers also
         ' begin at 1 rather than continuing after the top nets.
-        lPReviousXLoc = 0
-        lPReviousYLoc = 0
+        lPreviousXLoc = 0
+        lPreviousYLoc = 0
         lOptCount = 0
 
         ' One pass runs for each bottom net, following the same rules as the top loop.
@@ -1220,23 +1220,23 @@ ErrHandler:
                 If lpTempNet.OptomizeSequence = 0 Then
                     dblCurrentXLoc = lpTempNet.XLocation
                     dblCurrentYLoc = lpTempNet.YLocation
-                    dblA = DistancePointToPoint(lPReviousXLoc, lPReviousYLoc, dblCurrentXLoc, dblCurrentYLoc)
+                    dblA = DistancePointToPoint(lPreviousXLoc, lPreviousYLoc, dblCurrentXLoc, dblCurrentYLoc)
                     dblB = DistancePointToPoint(0, 0, dblCurrentXLoc, dblCurrentYLoc)
                     ' The bottom net nearest the origin wins.
                     If dblB < dblBSquared Then
                         dblASquared = dblA
                         dblBSquared = dblB
                         pTNet = lpTempNet
-                        lPReviousXLoc = dblCurrentXLoc
-                        lPReviousYLoc = dblCurrentYLoc
+                        lPreviousXLoc = dblCurrentXLoc
+                        lPreviousYLoc = dblCurrentYLoc
                     ElseIf dblB = dblBSquared Then
                         ' Ties go to the net closer to the last accepted point.
                         If dblA < dblASquared Then
                             dblASquared = dblA
                             dblBSquared = dblB
                             pTNet = lpTempNet
-                            lPReviousXLoc = dblCurrentXLoc
-                            lPReviousYLoc = dblCurrentYLoc
+                            lPreviousXLoc = dblCurrentXLoc
+                            lPreviousYLoc = dblCurrentYLoc
                         End If
                     End If
                 End If

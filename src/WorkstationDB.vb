@@ -90,7 +90,7 @@ Public Class WorkstationDB
                 ' A failed query shows the error text and then the SQL in two separate boxes and
                 ' stops, so tables loaded before it stay filled while later ones keep their
                 ' previous values.
-                MsgBox("Database Error:" & vbCrLf & CType(m_Database.ErrorMessage(myError), String), MsgBoxStyle.OkOnly, "Set Data Table")
+                MsgBox("Database Error:" & vbCrLf & m_Database.ErrorMessage(myError), MsgBoxStyle.OkOnly, "Set Data Table")
                 MsgBox("SQL: " & mySQL, MsgBoxStyle.OkOnly)
                 Return False
             End If
@@ -104,7 +104,7 @@ Public Class WorkstationDB
                 m_SequenceDataView.AllowDelete = True
                 m_SequenceDataView.AllowEdit = True
             Else
-                MsgBox("Database Error:" & vbCrLf & CType(m_Database.ErrorMessage(myError), String), MsgBoxStyle.OkOnly, "Set Data Table")
+                MsgBox("Database Error:" & vbCrLf & m_Database.ErrorMessage(myError), MsgBoxStyle.OkOnly, "Set Data Table")
                 MsgBox("SQL: " & mySQL, MsgBoxStyle.OkOnly)
                 Return False
             End If
@@ -118,7 +118,7 @@ Public Class WorkstationDB
                 m_ComponentDataView.AllowDelete = True
                 m_ComponentDataView.AllowEdit = True
             Else
-                MsgBox("Database Error:" & vbCrLf & CType(m_Database.ErrorMessage(myError), String), MsgBoxStyle.OkOnly, "Set Data Table")
+                MsgBox("Database Error:" & vbCrLf & m_Database.ErrorMessage(myError), MsgBoxStyle.OkOnly, "Set Data Table")
                 MsgBox("SQL: " & mySQL, MsgBoxStyle.OkOnly)
                 Return False
             End If
@@ -132,7 +132,7 @@ Public Class WorkstationDB
                 m_PinDataView.AllowDelete = True
                 m_PinDataView.AllowEdit = True
             Else
-                MsgBox("Database Error:" & vbCrLf & CType(m_Database.ErrorMessage(myError), String), MsgBoxStyle.OkOnly, "Set Data Table")
+                MsgBox("Database Error:" & vbCrLf & m_Database.ErrorMessage(myError), MsgBoxStyle.OkOnly, "Set Data Table")
                 MsgBox("SQL: " & mySQL, MsgBoxStyle.OkOnly)
                 Return False
             End If
@@ -146,7 +146,7 @@ Public Class WorkstationDB
                 m_RangeDataView.AllowDelete = True
                 m_RangeDataView.AllowEdit = True
             Else
-                MsgBox("Database Error:" & vbCrLf & CType(m_Database.ErrorMessage(myError), String), MsgBoxStyle.OkOnly, "Set Data Table")
+                MsgBox("Database Error:" & vbCrLf & m_Database.ErrorMessage(myError), MsgBoxStyle.OkOnly, "Set Data Table")
                 MsgBox("SQL: " & mySQL, MsgBoxStyle.OkOnly)
                 Return False
             End If
@@ -225,7 +225,7 @@ Public Class WorkstationDB
                     myTable.Rows(0).Item("BoardId") = myRow.Item("BoardId")
                     myTable.Rows(0).Item("FileData") = oFile
                     myValues = myTable.Rows(0).ItemArray
-                    myError = CType(m_Database.UpdateRecord("BoardCCFiles", myValues, CType(myValues(0).ToString, String), "FileId", iChangedRecords), HWVDBDatabase.HWDatabase.enumErrorCode)
+                    myError = m_Database.UpdateRecord("BoardCCFiles", myValues, myValues(0).ToString, "FileId", iChangedRecords)
                 Else
                     ' The value array is sized to the table's column count and left as Nothing
                     ' except column 1 (BoardId) and column 2 (file bytes); column 0, FileId, is
@@ -234,7 +234,7 @@ Public Class WorkstationDB
                     myTable.NewRow()
                     myValues(1) = myRow.Item("BoardId")
                     myValues(2) = oFile
-                    myError = CType(m_Database.AddRecord("BoardCCFiles", "FileId", myValues, myId), HWVDBDatabase.HWDatabase.enumErrorCode)
+                    myError = m_Database.AddRecord("BoardCCFiles", "FileId", myValues, myId)
                 End If
             End If
             ' Any non-Success status from the add or update is kept in m_LastDatabaseError and
@@ -499,7 +499,7 @@ Public Class WorkstationDB
                     m_ComponentDataView.AllowDelete = True
                     m_ComponentDataView.AllowEdit = True
                 Else
-                    MsgBox("Database Error:" & vbCrLf & CType(m_Database.ErrorMessage(myError), String), MsgBoxStyle.OkOnly, "Set Data Table")
+                    MsgBox("Database Error:" & vbCrLf & m_Database.ErrorMessage(myError), MsgBoxStyle.OkOnly, "Set Data Table")
                     MsgBox("SQL: " & mySQL, MsgBoxStyle.OkOnly)
                     Return False
                 End If
@@ -518,7 +518,7 @@ Public Class WorkstationDB
                         ' True is returned once the update has been attempted; the update's own
                         ' status is kept only in m_LastDatabaseError, so callers check
                         ' GetDatabaseErrorMessage.
-                        m_LastDatabaseError = m_Database.UpdateRecord("Components", myValues, CType(myValues(0).ToString, String), "CompNetId", iChangedRecords)
+                        m_LastDatabaseError = m_Database.UpdateRecord("Components", myValues, myValues(0).ToString, "CompNetId", iChangedRecords)
                         Return True
                     Else
                         MsgBox("Data Row Not Available", MsgBoxStyle.OkOnly, m_TableName & " - Set Number Of Pins")

@@ -755,14 +755,11 @@ BadErrorHandler:
           SOLRAZOFileClass.ExportRecordID = "PANEL"
         Else
           SOLRAZOFileClass.ExportBoardNumber = lst1.SelectedIndex()
-          Dim tempName As String
           ' The board is read from the selected line's text: the RefDes after the tab goes through
           ' GetFileName into ExportBoardRefDes, and the type before it into ExportBoardType. With
           ' nothing selected, lst1.Text is empty, InStr returns 0, and Left with length -1 raises,
           ' which sends control to the error handler.
-          tempName = Microsoft.VisualBasic.Right(lst1.Text, Len(lst1.Text) - InStr(1, lst1.Text, vbTab))
-          Dim sRef As String = GetFileName(tempName)
-          SOLRAZOFileClass.ExportBoardRefDes = sRef
+          SOLRAZOFileClass.ExportBoardRefDes = GetFileName(Microsoft.VisualBasic.Right(lst1.Text, Len(lst1.Text) - InStr(1, lst1.Text, vbTab)))
           ' Right keeps the text after the tab. For the line "ABC<Tab>U1", the length is 6 and the
           ' tab is at 4, so Right(text, 2) gives "U1"; Left(text, 3) gives "ABC".
           SOLRAZOFileClass.ExportBoardType = Microsoft.VisualBasic.Left(lst1.Text, InStr(1, lst1.Text, vbTab) - 1)
@@ -952,16 +949,12 @@ BadErrorHandler:
         ' PanelName, and marks both the type and the record as PANEL.
         If chk1.CheckState = CheckState.Checked Then
           SOLRAZOFileClass.ExportBoardNumber = -1
-          Dim sRef As String = GetFileName(SOLRAZOFileClass.PanelName)
-          SOLRAZOFileClass.ExportBoardRefDes = sRef
+          SOLRAZOFileClass.ExportBoardRefDes = GetFileName(SOLRAZOFileClass.PanelName)
           SOLRAZOFileClass.ExportBoardType = "PANEL"
           SOLRAZOFileClass.ExportRecordID = "PANEL"
         Else
           SOLRAZOFileClass.ExportBoardNumber = lst1.SelectedIndex()
-          Dim tempName As String
-          tempName = Microsoft.VisualBasic.Right(lst1.Text, Len(lst1.Text) - InStr(1, lst1.Text, vbTab))
-          Dim sRef As String = GetFileName(tempName)
-          SOLRAZOFileClass.ExportBoardRefDes = sRef
+          SOLRAZOFileClass.ExportBoardRefDes = GetFileName(Microsoft.VisualBasic.Right(lst1.Text, Len(lst1.Text) - InStr(1, lst1.Text, vbTab)))
           SOLRAZOFileClass.ExportBoardType = Microsoft.VisualBasic.Left(lst1.Text, InStr(1, lst1.Text, vbTab) - 1)
           SOLRAZOFileClass.ExportRecordID = "BOARD"
         End If
