@@ -29,9 +29,8 @@ ErrHandler:
 			
 			Call DisplayError("SOLRAZO IMPORT", "Board Get YSize")
 		End Get
-		Set(ByVal value As Double)
+		Set(ByVal Value As Double)
 			On Error GoTo ErrHandler
-			' VB is case-insensitive, so Value here binds to the setter parameter value.
 			mvarYSize = Value
 			
 			Exit Property
@@ -51,7 +50,7 @@ ErrHandler:
 	
 	Call DisplayError("SOLRAZO IMPORT", "Board Get XSize")
 		End Get
-		Set(ByVal value As Double)
+		Set(ByVal Value As Double)
 	On Error GoTo ErrHandler
 	mvarXSize = Value
 	
@@ -72,7 +71,7 @@ ErrHandler:
 	
 	Call DisplayError("SOLRAZO IMPORT", "Board Get Side")
 		End Get
-		Set(ByVal value As String)
+		Set(ByVal Value As String)
 	On Error GoTo ErrHandler
 	mvarSide = Value
 	
@@ -93,7 +92,7 @@ ErrHandler:
 	
 	Call DisplayError("SOLRAZO IMPORT", "Board Get Rotation")
 		End Get
-		Set(ByVal value As Double)
+		Set(ByVal Value As Double)
 	On Error GoTo ErrHandler
 	mvarRotation = Value
 	

@@ -142,7 +142,7 @@ ErrHandler:
         Get
             On Error GoTo ErrHandler
 
-            ' Creating the collection on first read lets callers use Boards.Count and Boards.ITEM
+            ' Creating the collection on first read lets callers use Boards.Count and Boards.Item
             ' at once, as OptomizeComponents does, without assigning a collection first.
             If mvarBoards Is Nothing Then
                 mvarBoards = New Boards
@@ -773,9 +773,9 @@ ErrHandler:
                 ' BoardType. If there is no match, the For loop ends with I_BoardType equal to
                 ' BoardTypes.Count + 1.
                 For I_BoardType = 1 To BoardTypes.Count
-                    If Boards.ITEM(I_Board).BoardType = BoardTypes.ITEM(I_BoardType).BoardID Then Exit For
+                    If Boards.Item(I_Board).BoardType = BoardTypes.Item(I_BoardType).BoardID Then Exit For
                 Next I_BoardType
-                ' This guard skips boards whose type was not found, so BoardTypes.ITEM is never
+                ' This guard skips boards whose type was not found, so BoardTypes.Item is never
                 ' indexed past its end.
                 If I_BoardType <= BoardTypes.Count Then
                     iTopCount = 0
@@ -783,8 +783,8 @@ ErrHandler:
                     ' The counting pass decides how many top and bottom selection passes will run.
                     ' SOLRAZOBoth results are counted on neither side, so those components are never
                     ' given a sequence.
-                    For I_Comp = 1 To BoardTypes.ITEM(I_BoardType).Components.Count
-                        Select Case SideToProbe(BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Side, BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Pins.ITEM(1).Side, BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Pins.ITEM(1).Technology)
+                    For I_Comp = 1 To BoardTypes.Item(I_BoardType).Components.Count
+                        Select Case SideToProbe(BoardTypes.Item(I_BoardType).Components.Item(I_Comp).Side, BoardTypes.Item(I_BoardType).Components.Item(I_Comp).Pins.Item(1).Side, BoardTypes.Item(I_BoardType).Components.Item(I_Comp).Pins.Item(1).Technology)
                             Case SOLRAZOFile.BoardSides.SOLRAZOTop
                                 iTopCount = iTopCount + 1
                             Case SOLRAZOFile.BoardSides.SOLRAZOBottom
@@ -806,12 +806,12 @@ ErrHandler:
                         dblASquared = 9999999
                         dblBSquared = 9999999
                         'run through the comp list
-                        For I_Comp = 1 To BoardTypes.ITEM(I_BoardType).Components.Count
+                        For I_Comp = 1 To BoardTypes.Item(I_BoardType).Components.Count
                             'if the component hasn't been optomized yet
-                            If BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).OptomizeSequence = 0 Then
+                            If BoardTypes.Item(I_BoardType).Components.Item(I_Comp).OptomizeSequence = 0 Then
                                 'Must be a top component
                                 sSide = ""
-                                Select Case SideToProbe(BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Side, BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Pins.ITEM(1).Side, BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Pins.ITEM(1).Technology)
+                                Select Case SideToProbe(BoardTypes.Item(I_BoardType).Components.Item(I_Comp).Side, BoardTypes.Item(I_BoardType).Components.Item(I_Comp).Pins.Item(1).Side, BoardTypes.Item(I_BoardType).Components.Item(I_Comp).Pins.Item(1).Technology)
                                     ' The component's side, pin 1's side and pin 1's technology
                                     ' together choose the side to probe. This is the same
                                     ' SideToProbe call that was used in the counting pass.
@@ -826,11 +826,11 @@ ErrHandler:
                                 ' a sequence of 0 until the bottom pass.
                                 If sSide = "TOP" Then
                                     'get the this XY from the pin
-                                    dblCurrentXLoc = ConvertXPosition(GetStringValue(BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Pins.ITEM(1).XLoc), UnitOfMeasure, False, PanelSizeX, 0, 0, 0)
+                                    dblCurrentXLoc = ConvertXPosition(GetStringValue(BoardTypes.Item(I_BoardType).Components.Item(I_Comp).Pins.Item(1).XLoc), UnitOfMeasure, False, PanelSizeX, 0, 0, 0)
                                     ' The top X conversion passes False as its third argument, and
                                     ' the bottom pass passes True. The Y conversion call is the
                                     ' same for both sides.
-                                    dblCurrentYLoc = ConvertYPosition(GetStringValue(BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Pins.ITEM(1).YLoc), UnitOfMeasure, PanelSizeY, 0, 0, 0)
+                                    dblCurrentYLoc = ConvertYPosition(GetStringValue(BoardTypes.Item(I_BoardType).Components.Item(I_Comp).Pins.Item(1).YLoc), UnitOfMeasure, PanelSizeY, 0, 0, 0)
                                     'A is the distance between this XY and the last XY
                                     dblA = DistancePointToPoint(lPreviousXLoc, lPreviousYLoc, dblCurrentXLoc, dblCurrentYLoc)
                                     'B is the distance from 0,0 to this XY
@@ -867,7 +867,7 @@ ErrHandler:
                             End If
                         Next I_Comp
                         'assign a sequence in the optomize list
-                        If I_Comp2 > 0 Then BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp2).OptomizeSequence = iTopLoop
+                        If I_Comp2 > 0 Then BoardTypes.Item(I_BoardType).Components.Item(I_Comp2).OptomizeSequence = iTopLoop
                     Next iTopLoop
                     ' Resetting to the origin keeps the bottom ordering from starting at the last
                     ' top component's position.
@@ -883,14 +883,14 @@ ErrHandler:
                         dblBSquared = 9999999
                         ' Each bottom pass rescans the whole component list, so the work grows
                         ' with the bottom count times the number of components.
-                        For I_Comp = 1 To BoardTypes.ITEM(I_BoardType).Components.Count
+                        For I_Comp = 1 To BoardTypes.Item(I_BoardType).Components.Count
                             ' Components that are already numbered, including every top component
                             ' sequenced above, are left out of the bottom search.
-                            If BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).OptomizeSequence = 0 Then
+                            If BoardTypes.Item(I_BoardType).Components.Item(I_Comp).OptomizeSequence = 0 Then
                                 ' The side is evaluated again here rather than being kept from the
                                 ' counting pass.
                                 sSide = ""
-                                Select Case SideToProbe(BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Side, BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Pins.ITEM(1).Side, BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Pins.ITEM(1).Technology)
+                                Select Case SideToProbe(BoardTypes.Item(I_BoardType).Components.Item(I_Comp).Side, BoardTypes.Item(I_BoardType).Components.Item(I_Comp).Pins.Item(1).Side, BoardTypes.Item(I_BoardType).Components.Item(I_Comp).Pins.Item(1).Technology)
                                     Case SOLRAZOFile.BoardSides.SOLRAZOTop
                                         sSide = "TOP"
                                     Case SOLRAZOFile.BoardSides.SOLRAZOBottom
@@ -903,8 +903,8 @@ ErrHandler:
                                     ' Here the X conversion passes True as its third argument,
                                     ' where the top pass passes False. This is the only difference
                                     ' between the two sides' position conversions.
-                                    dblCurrentXLoc = ConvertXPosition(GetStringValue(BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Pins.ITEM(1).XLoc), UnitOfMeasure, True, PanelSizeX, 0, 0, 0)
-                                    dblCurrentYLoc = ConvertYPosition(GetStringValue(BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Pins.ITEM(1).YLoc), UnitOfMeasure, PanelSizeY, 0, 0, 0)
+                                    dblCurrentXLoc = ConvertXPosition(GetStringValue(BoardTypes.Item(I_BoardType).Components.Item(I_Comp).Pins.Item(1).XLoc), UnitOfMeasure, True, PanelSizeX, 0, 0, 0)
+                                    dblCurrentYLoc = ConvertYPosition(GetStringValue(BoardTypes.Item(I_BoardType).Components.Item(I_Comp).Pins.Item(1).YLoc), UnitOfMeasure, PanelSizeY, 0, 0, 0)
                                     ' A is the distance from the last accepted point; it is used
                                     ' only to break ties in B.
                                     dblA = DistancePointToPoint(lPreviousXLoc, lPreviousYLoc, dblCurrentXLoc, dblCurrentYLoc)
@@ -935,7 +935,7 @@ ErrHandler:
                         ' Bottom numbers continue after the top ones. For example, with iTopCount
                         ' 4 and iBottomCount 2, top components get 1 to 4 and bottom components
                         ' get 5 and 6.
-                        If I_Comp2 > 0 Then BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp2).OptomizeSequence = iTopCount + iBottomLoop
+                        If I_Comp2 > 0 Then BoardTypes.Item(I_BoardType).Components.Item(I_Comp2).OptomizeSequence = iTopCount + iBottomLoop
                     Next iBottomLoop
                 End If
             Next I_Board
@@ -943,16 +943,16 @@ ErrHandler:
             'Step 1 determine how many probes we will need
             For I_BoardType = 1 To BoardTypes.Count
                 ' ExportBoardNumber counts from 0 while Boards counts from 1, so an
-                ' ExportBoardNumber of 0 selects Boards.ITEM(1).
-                If Boards.ITEM(ExportBoardNumber + 1).BoardType = BoardTypes.ITEM(I_BoardType).BoardID Then Exit For
+                ' ExportBoardNumber of 0 selects Boards.Item(1).
+                If Boards.Item(ExportBoardNumber + 1).BoardType = BoardTypes.Item(I_BoardType).BoardID Then Exit For
             Next I_BoardType
             ' If the board's type is not found in BoardTypes, this branch makes no change and the
             ' function still returns True.
             If I_BoardType <= BoardTypes.Count Then
                 ' Counts the top and bottom probes for the single board's type, in the same way as
                 ' the whole-panel branch.
-                For I_Comp = 1 To BoardTypes.ITEM(I_BoardType).Components.Count
-                    Select Case SideToProbe(BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Side, BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Pins.ITEM(1).Side, BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Pins.ITEM(1).Technology)
+                For I_Comp = 1 To BoardTypes.Item(I_BoardType).Components.Count
+                    Select Case SideToProbe(BoardTypes.Item(I_BoardType).Components.Item(I_Comp).Side, BoardTypes.Item(I_BoardType).Components.Item(I_Comp).Pins.Item(1).Side, BoardTypes.Item(I_BoardType).Components.Item(I_Comp).Pins.Item(1).Technology)
                         Case SOLRAZOFile.BoardSides.SOLRAZOTop
                             iTopCount = iTopCount + 1
                         Case SOLRAZOFile.BoardSides.SOLRAZOBottom
@@ -970,12 +970,12 @@ ErrHandler:
                     I_Comp2 = 0
                     dblASquared = 9999999
                     dblBSquared = 9999999
-                    For I_Comp = 1 To BoardTypes.ITEM(I_BoardType).Components.Count
+                    For I_Comp = 1 To BoardTypes.Item(I_BoardType).Components.Count
                         ' A sequence of 0 marks a component that is still unordered; every other
                         ' value takes it out of the search.
-                        If BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).OptomizeSequence = 0 Then
+                        If BoardTypes.Item(I_BoardType).Components.Item(I_Comp).OptomizeSequence = 0 Then
                             sSide = ""
-                            Select Case SideToProbe(BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Side, BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Pins.ITEM(1).Side, BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Pins.ITEM(1).Technology)
+                            Select Case SideToProbe(BoardTypes.Item(I_BoardType).Components.Item(I_Comp).Side, BoardTypes.Item(I_BoardType).Components.Item(I_Comp).Pins.Item(1).Side, BoardTypes.Item(I_BoardType).Components.Item(I_Comp).Pins.Item(1).Technology)
                                 Case SOLRAZOFile.BoardSides.SOLRAZOTop
                                     sSide = "TOP"
                                 Case SOLRAZOFile.BoardSides.SOLRAZOBottom
@@ -988,8 +988,8 @@ ErrHandler:
                             If sSide = "TOP" Then
                                 ' False is the top-side setting of ConvertXPosition's third
                                 ' argument, as in the whole-panel branch.
-                                dblCurrentXLoc = ConvertXPosition(GetStringValue(BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Pins.ITEM(1).XLoc), UnitOfMeasure, False, PanelSizeX, 0, 0, 0)
-                                dblCurrentYLoc = ConvertYPosition(GetStringValue(BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Pins.ITEM(1).YLoc), UnitOfMeasure, PanelSizeY, 0, 0, 0)
+                                dblCurrentXLoc = ConvertXPosition(GetStringValue(BoardTypes.Item(I_BoardType).Components.Item(I_Comp).Pins.Item(1).XLoc), UnitOfMeasure, False, PanelSizeX, 0, 0, 0)
+                                dblCurrentYLoc = ConvertYPosition(GetStringValue(BoardTypes.Item(I_BoardType).Components.Item(I_Comp).Pins.Item(1).YLoc), UnitOfMeasure, PanelSizeY, 0, 0, 0)
                                 dblA = DistancePointToPoint(lPreviousXLoc, lPreviousYLoc, dblCurrentXLoc, dblCurrentYLoc)
                                 dblB = DistancePointToPoint(0, 0, dblCurrentXLoc, dblCurrentYLoc)
                                 ' The candidate nearest the origin is preferred, and its position
@@ -1017,7 +1017,7 @@ ErrHandler:
                     Next I_Comp
                     ' The chosen component's sequence number is the number of the pass that picked
                     ' it.
-                    If I_Comp2 > 0 Then BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp2).OptomizeSequence = iTopLoop
+                    If I_Comp2 > 0 Then BoardTypes.Item(I_BoardType).Components.Item(I_Comp2).OptomizeSequence = iTopLoop
                 Next iTopLoop
                 ' The origin is again the reference point for the bottom side.
                 lPreviousXLoc = 0
@@ -1027,12 +1027,12 @@ ErrHandler:
                     I_Comp2 = 0
                     dblASquared = 9999999
                     dblBSquared = 9999999
-                    For I_Comp = 1 To BoardTypes.ITEM(I_BoardType).Components.Count
+                    For I_Comp = 1 To BoardTypes.Item(I_BoardType).Components.Count
                         ' Top components numbered above are already nonzero, so only bottom
                         ' candidates that are still unordered remain.
-                        If BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).OptomizeSequence = 0 Then
+                        If BoardTypes.Item(I_BoardType).Components.Item(I_Comp).OptomizeSequence = 0 Then
                             sSide = ""
-                            Select Case SideToProbe(BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Side, BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Pins.ITEM(1).Side, BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Pins.ITEM(1).Technology)
+                            Select Case SideToProbe(BoardTypes.Item(I_BoardType).Components.Item(I_Comp).Side, BoardTypes.Item(I_BoardType).Components.Item(I_Comp).Pins.Item(1).Side, BoardTypes.Item(I_BoardType).Components.Item(I_Comp).Pins.Item(1).Technology)
                                 Case SOLRAZOFile.BoardSides.SOLRAZOTop
                                     sSide = "TOP"
                                 Case SOLRAZOFile.BoardSides.SOLRAZOBottom
@@ -1044,8 +1044,8 @@ ErrHandler:
                             If sSide = "BOTTOM" Then
                                 ' True is the bottom-side setting of ConvertXPosition's third
                                 ' argument.
-                                dblCurrentXLoc = ConvertXPosition(GetStringValue(BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Pins.ITEM(1).XLoc), UnitOfMeasure, True, PanelSizeX, 0, 0, 0)
-                                dblCurrentYLoc = ConvertYPosition(GetStringValue(BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp).Pins.ITEM(1).YLoc), UnitOfMeasure, PanelSizeY, 0, 0, 0)
+                                dblCurrentXLoc = ConvertXPosition(GetStringValue(BoardTypes.Item(I_BoardType).Components.Item(I_Comp).Pins.Item(1).XLoc), UnitOfMeasure, True, PanelSizeX, 0, 0, 0)
+                                dblCurrentYLoc = ConvertYPosition(GetStringValue(BoardTypes.Item(I_BoardType).Components.Item(I_Comp).Pins.Item(1).YLoc), UnitOfMeasure, PanelSizeY, 0, 0, 0)
                                 dblA = DistancePointToPoint(lPreviousXLoc, lPreviousYLoc, dblCurrentXLoc, dblCurrentYLoc)
                                 dblB = DistancePointToPoint(0, 0, dblCurrentXLoc, dblCurrentYLoc)
                                 ' The smaller B wins, as on the top side.
@@ -1071,7 +1071,7 @@ ErrHandler:
                     Next I_Comp
                     ' The offset by iTopCount keeps bottom sequence numbers from repeating top
                     ' ones.
-                    If I_Comp2 > 0 Then BoardTypes.ITEM(I_BoardType).Components.ITEM(I_Comp2).OptomizeSequence = iTopCount + iBottomLoop
+                    If I_Comp2 > 0 Then BoardTypes.Item(I_BoardType).Components.Item(I_Comp2).OptomizeSequence = iTopCount + iBottomLoop
                 Next iBottomLoop
             End If
         End If

@@ -256,9 +256,7 @@ Module modGlobal
 
         Catch ex As Exception
             MsgBox(ex.Message & vbCrLf & vbCrLf & ex.StackTrace, MsgBoxStyle.Critical, "Convert Coordinate")
-            ' After the message, the string 0 is returned; Option Strict Off lets it convert to
-            ' 0.0.
-            Return "0"
+            Return 0
         End Try
     End Function
     'Convert the string to double
