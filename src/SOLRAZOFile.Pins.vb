@@ -19,7 +19,6 @@ Partial Friend Class SOLRAZOFile
         Dim yLoc As Double
         Dim xLoc3 As Double
         Dim yLoc3 As Double
-        Dim i As Integer
         Dim bAllowProbe As Boolean
         Dim bResults As Boolean
         Dim sDBSetting As String

@@ -39,13 +39,13 @@ Partial Friend Class SOLRAZOFile
         Dim iComp As Short
         ' Used only as a repeat counter when emptying TopNets and BottomNets.
         Dim iNetNameCount As Short
-        ' Slot in NetListIdVariant for the current top net in the single-board pass, so its pin
+        ' Slot in NetNameIDs for the current top net in the single-board pass, so its pin
         ' count and limit check apply to that net's own entry.
         Dim iHitIndex As Integer
         ' Lookup table for one side's pass, rebuilt empty before each top and bottom pass. Each
         ' entry holds a net name, the database ID returned for it and how many pins were created
         ' for it.
-        Dim NetListIdVariant() As NetNameID
+        Dim NetNameIDs() As NetNameID
         'DD1MC-9314 Assign and use Net Name to Net ID
         Dim oNet As SOLRAZONet
         Dim sTEMP_Net_ID As String
@@ -408,7 +408,7 @@ Partial Friend Class SOLRAZOFile
                         If bCreateTopSeq = True Then
 
                             'DD1MC-9314 Assign and use Net Name to Net ID
-                            NetListIdVariant = New NetNameID() {}
+                            NetNameIDs = New NetNameID() {}
                             ' Entries in TopNets carry a PinName, and several can share one
                             ' NetName. The table lets the net component be created once per name,
                             ' while every entry adds a pin to it.
@@ -420,9 +420,9 @@ Partial Friend Class SOLRAZOFile
                                 FindTopCommonNet(oNet, oCommonNet)
 
                                 'WS99902 -- calculate net ID only once.
-                                For i = 0 To NetListIdVariant.Length - 1
-                                    If NetListIdVariant(i).sNetName = oNet.NetName Then
-                                        sTEMP_Net_ID = NetListIdVariant(i).sId
+                                For i = 0 To NetNameIDs.Length - 1
+                                    If NetNameIDs(i).sNetName = oNet.NetName Then
+                                        sTEMP_Net_ID = NetNameIDs(i).sId
                                         Exit For
                                     End If
                                 Next
@@ -433,16 +433,16 @@ Partial Friend Class SOLRAZOFile
                                     ' that value, which grows the array by exactly one slot. For
                                     ' example, from length 0 it becomes one element at index 0;
                                     ' from length 3 the new slot is index 3.
-                                    ReDim Preserve NetListIdVariant(NetListIdVariant.Length)
+                                    ReDim Preserve NetNameIDs(NetNameIDs.Length)
 
                                     ' sTEMP_Net_ID is read straight after a successful call and
                                     ' stored as the net's ID in the new table slot.
                                     If CreateNetComponent(iBoard, oNet, oTextStreamTop, oTextStreamBottom, sTopSequenceID, sBottomSequenceID, "TOP", sTEMP_Net_ID, True) = True Then
                                         OutputStatus("Created " & Boards(iBoard).RefDes & " B" & iBoard & oNet.NetName & " Net in TOP Sequence", ResultsObject, oTextStreamTop)
 
-                                        NetListIdVariant(NetListIdVariant.Length - 1).sId = sTEMP_Net_ID
-                                        NetListIdVariant(NetListIdVariant.Length - 1).sNetName = oNet.NetName
-                                        NetListIdVariant(NetListIdVariant.Length - 1).iNumberOfPins = 0
+                                        NetNameIDs(NetNameIDs.Length - 1).sId = sTEMP_Net_ID
+                                        NetNameIDs(NetNameIDs.Length - 1).sNetName = oNet.NetName
+                                        NetNameIDs(NetNameIDs.Length - 1).iNumberOfPins = 0
 
                                     Else
                                         OutputStatus("ERROR Creating " & oNet.NetName, ResultsObject, oTextStreamTop)
@@ -451,13 +451,11 @@ Partial Friend Class SOLRAZOFile
                                 End If
 
 
-                                Dim y As Integer
                                 ' i is this net's slot: where the search found it, or the slot just added.
-                                If NetListIdVariant(i).iNumberOfPins < mvarNetNodeLimit Then
-                                    If CreateNetPin(sTEMP_Net_ID, NetListIdVariant(i).iNumberOfPins + 1, oNet, oTextStreamTop, oTextStreamBottom, "TOP", sCommonNet, oCommonNet) = True Then
+                                If NetNameIDs(i).iNumberOfPins < mvarNetNodeLimit Then
+                                    If CreateNetPin(sTEMP_Net_ID, NetNameIDs(i).iNumberOfPins + 1, oNet, oTextStreamTop, oTextStreamBottom, "TOP", sCommonNet, oCommonNet) = True Then
                                         OutputStatus("Created B" & iBoard & oNet.NetName & " Net Pin at node " & oNet.PinName, ResultsObject, oTextStreamTop)
-                                        y = i
-                                        NetListIdVariant(y).iNumberOfPins = NetListIdVariant(y).iNumberOfPins + 1
+                                        NetNameIDs(i).iNumberOfPins = NetNameIDs(i).iNumberOfPins + 1
 
                                     Else
                                         OutputStatus("ERROR Creating " & oNet.NetName & " Net at " & oNet.PinName, ResultsObject, oTextStreamTop)
@@ -470,12 +468,12 @@ Partial Friend Class SOLRAZOFile
                             ' After all pins are processed, each net's accumulated iNumberOfPins
                             ' is written to the database. Pins skipped by the limit or by a
                             ' failure are not counted.
-                            For i = 0 To NetListIdVariant.Length - 1
-                                If Not m_WorkstationDB.SetNetNumberOfPins(NetListIdVariant(i).sId, NetListIdVariant(i).iNumberOfPins) Then
-                                    OutputStatus("ERROR Creating " & NetListIdVariant(i).sNetName & " Net at " & NetListIdVariant(i).sId, ResultsObject, oTextStreamTop)
+                            For i = 0 To NetNameIDs.Length - 1
+                                If Not m_WorkstationDB.SetNetNumberOfPins(NetNameIDs(i).sId, NetNameIDs(i).iNumberOfPins) Then
+                                    OutputStatus("ERROR Creating " & NetNameIDs(i).sNetName & " Net at " & NetNameIDs(i).sId, ResultsObject, oTextStreamTop)
                                     bScanFile = False
                                 Else
-                                    OutputStatus("Number Of Pins " & NetListIdVariant(i).sNetName & " Set to " & NetListIdVariant(i).iNumberOfPins, ResultsObject, oTextStreamTop)
+                                    OutputStatus("Number Of Pins " & NetNameIDs(i).sNetName & " Set to " & NetNameIDs(i).iNumberOfPins, ResultsObject, oTextStreamTop)
                                 End If
                             Next
 
@@ -500,7 +498,7 @@ Partial Friend Class SOLRAZOFile
                             ' A fresh table for the bottom side. A net name already written on top
                             ' gets its own bottom net, because lookups only search this side's
                             ' entries.
-                            NetListIdVariant = New NetNameID() {}
+                            NetNameIDs = New NetNameID() {}
                             For Each oNet In BottomNets
                                 System.Windows.Forms.Application.DoEvents()
                                 sTEMP_Net_ID = ""
@@ -509,24 +507,24 @@ Partial Friend Class SOLRAZOFile
                                 FindBottomCommonNet(oNet, oCommonNet)
 
                                 'WS99902 -- calculate net ID only once.
-                                For i = 0 To NetListIdVariant.Length - 1
-                                    If NetListIdVariant(i).sNetName = oNet.NetName Then
-                                        sTEMP_Net_ID = NetListIdVariant(i).sId
+                                For i = 0 To NetNameIDs.Length - 1
+                                    If NetNameIDs(i).sNetName = oNet.NetName Then
+                                        sTEMP_Net_ID = NetNameIDs(i).sId
                                         Exit For
                                     End If
                                 Next
 
                                 If sTEMP_Net_ID = "" Then
                                     'DD1MC-11836 create a net
-                                    ReDim Preserve NetListIdVariant(NetListIdVariant.Length)   'DD1MC-11690
+                                    ReDim Preserve NetNameIDs(NetNameIDs.Length)   'DD1MC-11690
 
                                     If CreateNetComponent(iBoard, oNet, oTextStreamTop, oTextStreamBottom, sTopSequenceID, sBottomSequenceID, "BOTTOM", sTEMP_Net_ID, True) = True Then
 
                                         OutputStatus("Created " & Boards(iBoard).RefDes & " B" & iBoard & oNet.NetName & " Net in BOTTOM Sequence", ResultsObject, , oTextStreamBottom)
 
-                                        NetListIdVariant(NetListIdVariant.Length - 1).sId = sTEMP_Net_ID
-                                        NetListIdVariant(NetListIdVariant.Length - 1).sNetName = oNet.NetName
-                                        NetListIdVariant(NetListIdVariant.Length - 1).iNumberOfPins = 0
+                                        NetNameIDs(NetNameIDs.Length - 1).sId = sTEMP_Net_ID
+                                        NetNameIDs(NetNameIDs.Length - 1).sNetName = oNet.NetName
+                                        NetNameIDs(NetNameIDs.Length - 1).iNumberOfPins = 0
                                     Else
                                         OutputStatus("ERROR Creating " & oNet.NetName, ResultsObject, , oTextStreamBottom)
                                         bScanFile = False
@@ -534,10 +532,10 @@ Partial Friend Class SOLRAZOFile
 
                                 End If
                                 ' i is this net's slot: where the search found it, or the slot just added.
-                                If NetListIdVariant(i).iNumberOfPins < mvarNetNodeLimit Then
-                                    If CreateNetPin(sTEMP_Net_ID, NetListIdVariant(i).iNumberOfPins + 1, oNet, oTextStreamTop, oTextStreamBottom, "BOTTOM", sCommonNet, oCommonNet) = True Then
+                                If NetNameIDs(i).iNumberOfPins < mvarNetNodeLimit Then
+                                    If CreateNetPin(sTEMP_Net_ID, NetNameIDs(i).iNumberOfPins + 1, oNet, oTextStreamTop, oTextStreamBottom, "BOTTOM", sCommonNet, oCommonNet) = True Then
                                         OutputStatus("Created B" & iBoard & oNet.NetName & " Net Pin at node " & oNet.PinName, ResultsObject, , oTextStreamBottom)
-                                        NetListIdVariant(i).iNumberOfPins = NetListIdVariant(i).iNumberOfPins + 1
+                                        NetNameIDs(i).iNumberOfPins = NetNameIDs(i).iNumberOfPins + 1
                                     Else
                                         OutputStatus("ERROR Creating " & oNet.NetName & " Net at " & oNet.PinName, ResultsObject, , oTextStreamBottom)
                                         bScanFile = False
@@ -551,12 +549,12 @@ Partial Friend Class SOLRAZOFile
                                 ResultsObject.Refresh()
                             Next
                             ' Writes each bottom net's final pin count to the database.
-                            For i = 0 To NetListIdVariant.Length - 1
-                                If Not m_WorkstationDB.SetNetNumberOfPins(NetListIdVariant(i).sId, NetListIdVariant(i).iNumberOfPins) Then
-                                    OutputStatus("ERROR Creating " & NetListIdVariant(i).sNetName & " Net at " & NetListIdVariant(i).sId, ResultsObject, , oTextStreamBottom)
+                            For i = 0 To NetNameIDs.Length - 1
+                                If Not m_WorkstationDB.SetNetNumberOfPins(NetNameIDs(i).sId, NetNameIDs(i).iNumberOfPins) Then
+                                    OutputStatus("ERROR Creating " & NetNameIDs(i).sNetName & " Net at " & NetNameIDs(i).sId, ResultsObject, , oTextStreamBottom)
                                     bScanFile = False
                                 Else
-                                    OutputStatus("Number Of Pins " & NetListIdVariant(i).sNetName & " Set to " & NetListIdVariant(i).iNumberOfPins, ResultsObject, , oTextStreamBottom)
+                                    OutputStatus("Number Of Pins " & NetNameIDs(i).sNetName & " Set to " & NetNameIDs(i).iNumberOfPins, ResultsObject, , oTextStreamBottom)
                                 End If
                             Next
 
@@ -614,7 +612,7 @@ Partial Friend Class SOLRAZOFile
                         End If
                         If bCreateTopSeq = True Then
                             'DD1MC-9314 Assign and use Net Name to Net ID
-                            NetListIdVariant = New NetNameID() {}
+                            NetNameIDs = New NetNameID() {}
 
                             For Each oNet In TopNets
                                 System.Windows.Forms.Application.DoEvents()
@@ -623,9 +621,9 @@ Partial Friend Class SOLRAZOFile
 
 
                                 'WS99902 -- calculate net ID only once.
-                                For i = 0 To NetListIdVariant.Length - 1
-                                    If NetListIdVariant(i).sNetName = oNet.NetName Then
-                                        sTEMP_Net_ID = NetListIdVariant(i).sId
+                                For i = 0 To NetNameIDs.Length - 1
+                                    If NetNameIDs(i).sNetName = oNet.NetName Then
+                                        sTEMP_Net_ID = NetNameIDs(i).sId
                                         iHitIndex = i
                                         Exit For
                                     End If
@@ -633,19 +631,19 @@ Partial Friend Class SOLRAZOFile
 
                                 If sTEMP_Net_ID = "" Then
                                     'We need to create the net in the board
-                                    ReDim Preserve NetListIdVariant(NetListIdVariant.Length) 'DD1MC-11690
+                                    ReDim Preserve NetNameIDs(NetNameIDs.Length) 'DD1MC-11690
                                     ' The new net takes the slot just added by ReDim Preserve,
                                     ' which is the last index, whether or not it is created.
-                                    iHitIndex = NetListIdVariant.Length - 1
+                                    iHitIndex = NetNameIDs.Length - 1
 
                                     ' Passes -1 as the board argument and False as the last
                                     ' argument, where the all-boards branch passes the board index
                                     ' and True.
                                     If CreateNetComponent(-1, oNet, oTextStreamTop, oTextStreamBottom, sTopSequenceID, sBottomSequenceID, "TOP", sTEMP_Net_ID, False) = True Then
                                         OutputStatus("Created " & oNet.NetName & " Net in TOP Sequence", ResultsObject, oTextStreamTop)
-                                        NetListIdVariant(iHitIndex).sId = sTEMP_Net_ID
-                                        NetListIdVariant(iHitIndex).sNetName = oNet.NetName
-                                        NetListIdVariant(iHitIndex).iNumberOfPins = 0
+                                        NetNameIDs(iHitIndex).sId = sTEMP_Net_ID
+                                        NetNameIDs(iHitIndex).sNetName = oNet.NetName
+                                        NetNameIDs(iHitIndex).iNumberOfPins = 0
                                     Else
                                         OutputStatus("ERROR Creating " & oNet.NetName, ResultsObject, oTextStreamTop)
                                         bScanFile = False
@@ -654,14 +652,14 @@ Partial Friend Class SOLRAZOFile
                                 ' mvarNetNodeLimit caps the pins per net. For example, with a
                                 ' limit of 4, the fifth and later entries for the same name are
                                 ' only logged as Not Created Due To Limit.
-                                If NetListIdVariant(iHitIndex).iNumberOfPins < mvarNetNodeLimit Then
+                                If NetNameIDs(iHitIndex).iNumberOfPins < mvarNetNodeLimit Then
                                     ' The pin number passed is the current count plus one, so a
                                     ' net's pins are numbered 1, 2, 3 in the order their entries
                                     ' come out of TopNets. The counter rises only on success, so a
                                     ' failed pin's number is reused by the next one.
-                                    If CreateNetPin(sTEMP_Net_ID, NetListIdVariant(iHitIndex).iNumberOfPins + 1, oNet, oTextStreamTop, oTextStreamBottom, "TOP", sCommonNet, oCommonNet) = True Then
+                                    If CreateNetPin(sTEMP_Net_ID, NetNameIDs(iHitIndex).iNumberOfPins + 1, oNet, oTextStreamTop, oTextStreamBottom, "TOP", sCommonNet, oCommonNet) = True Then
                                         OutputStatus("Created Top " & oNet.NetName & " Net Pin at node " & oNet.PinName, ResultsObject, oTextStreamTop)
-                                        NetListIdVariant(iHitIndex).iNumberOfPins = NetListIdVariant(iHitIndex).iNumberOfPins + 1
+                                        NetNameIDs(iHitIndex).iNumberOfPins = NetNameIDs(iHitIndex).iNumberOfPins + 1
                                     Else
                                         OutputStatus("ERROR Creating Top " & oNet.NetName & " Net at " & oNet.PinName, ResultsObject, oTextStreamTop)
                                         bScanFile = False
@@ -672,12 +670,12 @@ Partial Friend Class SOLRAZOFile
                             Next
 
                             ' Stores each top net's final pin count.
-                            For i = 0 To NetListIdVariant.Length - 1
-                                If Not m_WorkstationDB.SetNetNumberOfPins(NetListIdVariant(i).sId, NetListIdVariant(i).iNumberOfPins) Then
-                                    OutputStatus("ERROR Setting Number of Pins Top " & NetListIdVariant(i).sNetName & " Net at " & NetListIdVariant(i).sId, ResultsObject, oTextStreamTop)
+                            For i = 0 To NetNameIDs.Length - 1
+                                If Not m_WorkstationDB.SetNetNumberOfPins(NetNameIDs(i).sId, NetNameIDs(i).iNumberOfPins) Then
+                                    OutputStatus("ERROR Setting Number of Pins Top " & NetNameIDs(i).sNetName & " Net at " & NetNameIDs(i).sId, ResultsObject, oTextStreamTop)
                                     bScanFile = False
                                 Else
-                                    OutputStatus("Number Of Pins Top " & NetListIdVariant(i).sNetName & " Set to " & NetListIdVariant(i).iNumberOfPins, ResultsObject, oTextStreamTop)
+                                    OutputStatus("Number Of Pins Top " & NetNameIDs(i).sNetName & " Set to " & NetNameIDs(i).iNumberOfPins, ResultsObject, oTextStreamTop)
                                 End If
                             Next
 
@@ -695,7 +693,7 @@ Partial Friend Class SOLRAZOFile
                         End If
 
                         If bCreateBottomSeq = True Then
-                            NetListIdVariant = New NetNameID() {}
+                            NetNameIDs = New NetNameID() {}
                             ' Bottom pass for the single board, with its own table rebuilt empty.
                             For Each oNet In BottomNets
                                 System.Windows.Forms.Application.DoEvents()
@@ -703,16 +701,16 @@ Partial Friend Class SOLRAZOFile
                                 FindBottomCommonNet(oNet, oCommonNet)
 
                                 'WS99902 -- calculate net ID only once.
-                                For i = 0 To NetListIdVariant.Length - 1
-                                    If NetListIdVariant(i).sNetName = oNet.NetName Then
-                                        sTEMP_Net_ID = NetListIdVariant(i).sId
+                                For i = 0 To NetNameIDs.Length - 1
+                                    If NetNameIDs(i).sNetName = oNet.NetName Then
+                                        sTEMP_Net_ID = NetNameIDs(i).sId
                                         Exit For
                                     End If
                                 Next
 
                                 If sTEMP_Net_ID = "" Then
                                     'We need to create the net in the board
-                                    ReDim Preserve NetListIdVariant(NetListIdVariant.Length) 'DD1MC-11690
+                                    ReDim Preserve NetNameIDs(NetNameIDs.Length) 'DD1MC-11690
 
                                     If CreateNetComponent(-1, oNet, oTextStreamTop, oTextStreamBottom, sTopSequenceID, sBottomSequenceID, "BOTTOM", sTEMP_Net_ID, False) = True Then
                                         OutputStatus("Created " & oNet.NetName & " Net in BOTTOM Sequence", ResultsObject, , oTextStreamBottom)
@@ -723,16 +721,16 @@ Partial Friend Class SOLRAZOFile
                                     ' For a new name, i is pointed at the slot just added, so both
                                     ' the new-name and repeat-name cases leave i on the current
                                     ' net's entry.
-                                    i = NetListIdVariant.Length - 1
-                                    NetListIdVariant(i).sId = sTEMP_Net_ID
-                                    NetListIdVariant(i).sNetName = oNet.NetName
-                                    NetListIdVariant(i).iNumberOfPins = 0
+                                    i = NetNameIDs.Length - 1
+                                    NetNameIDs(i).sId = sTEMP_Net_ID
+                                    NetNameIDs(i).sNetName = oNet.NetName
+                                    NetNameIDs(i).iNumberOfPins = 0
                                 End If
                                 ' Same per-net cap as the top pass, applied through slot i.
-                                If NetListIdVariant(i).iNumberOfPins < mvarNetNodeLimit Then
-                                    If CreateNetPin(sTEMP_Net_ID, NetListIdVariant(i).iNumberOfPins + 1, oNet, oTextStreamTop, oTextStreamBottom, "BOTTOM", sCommonNet, oCommonNet) = True Then
+                                If NetNameIDs(i).iNumberOfPins < mvarNetNodeLimit Then
+                                    If CreateNetPin(sTEMP_Net_ID, NetNameIDs(i).iNumberOfPins + 1, oNet, oTextStreamTop, oTextStreamBottom, "BOTTOM", sCommonNet, oCommonNet) = True Then
                                         OutputStatus("Created Bottom " & oNet.NetName & " Net Pin at node " & oNet.PinName, ResultsObject, , oTextStreamBottom)
-                                        NetListIdVariant(i).iNumberOfPins = NetListIdVariant(i).iNumberOfPins + 1
+                                        NetNameIDs(i).iNumberOfPins = NetNameIDs(i).iNumberOfPins + 1
                                     Else
                                         OutputStatus("ERROR Creating Bottom " & oNet.NetName & " Net at " & oNet.PinName, ResultsObject, , oTextStreamBottom)
                                         bScanFile = False
@@ -743,12 +741,12 @@ Partial Friend Class SOLRAZOFile
                             Next
                             ' Writes each bottom net's final pin count; i is free for reuse here
                             ' because the per-net loop is done.
-                            For i = 0 To NetListIdVariant.Length - 1
-                                If Not m_WorkstationDB.SetNetNumberOfPins(NetListIdVariant(i).sId, NetListIdVariant(i).iNumberOfPins) Then
-                                    OutputStatus("ERROR Creating Bottom " & NetListIdVariant(i).sNetName & " Net at " & NetListIdVariant(i).sId, ResultsObject, , oTextStreamBottom)
+                            For i = 0 To NetNameIDs.Length - 1
+                                If Not m_WorkstationDB.SetNetNumberOfPins(NetNameIDs(i).sId, NetNameIDs(i).iNumberOfPins) Then
+                                    OutputStatus("ERROR Creating Bottom " & NetNameIDs(i).sNetName & " Net at " & NetNameIDs(i).sId, ResultsObject, , oTextStreamBottom)
                                     bScanFile = False
                                 Else
-                                    OutputStatus("Number Of Pins Bottom " & NetListIdVariant(i).sNetName & " Set to " & NetListIdVariant(i).iNumberOfPins, ResultsObject, , oTextStreamBottom)
+                                    OutputStatus("Number Of Pins Bottom " & NetNameIDs(i).sNetName & " Set to " & NetNameIDs(i).iNumberOfPins, ResultsObject, , oTextStreamBottom)
                                 End If
                             Next
 

@@ -255,7 +255,7 @@ Partial Friend Class SOLRAZOFile
             Else 'Else If Not Found
                 ' The error text is looked up by the code AddSequence returned, and sTopSequenceID
                 ' is left unchanged on this path.
-                sError = CStr(m_WorkstationDB.ErrorMessage(iError))
+                sError = m_WorkstationDB.ErrorMessage(iError)
                 tsTopLog.WriteLine("Error: " & sError & " Create Top Side Sequence Record FAILED***")
                 CreateTopSequence = False
             End If 'iError = 0
@@ -488,7 +488,7 @@ Partial Friend Class SOLRAZOFile
             Else 'Else If Not Found
                 ' No assignment is made on this path, so the function returns its default False
                 ' after logging the error.
-                sError = CStr(m_WorkstationDB.ErrorMessage(iError))
+                sError = m_WorkstationDB.ErrorMessage(iError)
                 tsBottomLog.WriteLine("Error: " & sError & " Create Bottom Side Sequence Record FAILED***")
             End If 'iError = 0
         Catch excep As Exception
