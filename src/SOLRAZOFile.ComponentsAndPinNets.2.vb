@@ -30,8 +30,8 @@ Partial Friend Class SOLRAZOFile
             dX = ConvertCoordnate(sUnitofMeasure, m_BoardUnitOfMeasure, dPanelX) - ConvertCoordnate(sUnitofMeasure, m_BoardUnitOfMeasure, dValue)
         End If
 
-        dSpacerOffset = ConvertCoordnate("MILS", m_BoardUnitOfMeasure, 800) 'Between Boards
-        dLeftTopOffset = ConvertCoordnate("MILS", m_BoardUnitOfMeasure, 2500) 'Between Panels (Left and Top)
+        dSpacerOffset = ConvertCoordnate("MILS", m_BoardUnitOfMeasure, gcBoardSpacerOffset) 'Between Boards
+        dLeftTopOffset = ConvertCoordnate("MILS", m_BoardUnitOfMeasure, gcAlignCameraOffsetX) 'Between Panels (Left and Top)
         ' Settings 2 and 3 add the 800 mil board spacer in X. Settings 0 and 1 add only the 2500
         ' mil panel margin, and any other value adds nothing. Example in MILS: panel width 5000,
         ' value 1200, bMirror False and setting 2 give 5000 - 1200 + 2500 + 800 = 6600.
@@ -67,8 +67,8 @@ ErrorHandler:
         'Always mirror
         dY = ConvertCoordnate(sUnitofMeasure, m_BoardUnitOfMeasure, dPanelSizeY) - ConvertCoordnate(sUnitofMeasure, m_BoardUnitOfMeasure, dValue)
 
-        dSpacerOffset = ConvertCoordnate("MILS", m_BoardUnitOfMeasure, 800) 'Between Boards
-        dOffset = ConvertCoordnate("MILS", m_BoardUnitOfMeasure, 200) 'Between Panels (Bottom and Top)
+        dSpacerOffset = ConvertCoordnate("MILS", m_BoardUnitOfMeasure, gcBoardSpacerOffset) 'Between Boards
+        dOffset = ConvertCoordnate("MILS", m_BoardUnitOfMeasure, gcAlignCameraOffsetY) 'Between Panels (Bottom and Top)
         ' Settings 1 and 3 add the 800 mil spacer in Y. Settings 0 and 2 add only the 200 mil
         ' margin, and any other value adds nothing. So the spacer is set for X by 2 and 3 and for
         ' Y by odd values. Example in MILS: panel height 4000, value 1000 and setting 1 give 4000
@@ -234,7 +234,7 @@ ErrorHandler:
                 cCompSOLRAZO.YLoc = dTempYLoc
                 vFields(25) = 0  'Align1 CCW(-360/360)
                 'Align 2X
-                vFields(NumberOfColumnInPin) = 0
+                vFields(26) = 0
                 'Align 2Y
                 vFields(27) = 0
                 'Align2 CCW(-360/360)
@@ -247,9 +247,7 @@ ErrorHandler:
                 dTempXLoc = ExportBottomAlign2X
                 sTempUOM = UnitOfMeasure
                 bTempBoolean = False
-                ' NumberOfColumnInPin is 26, so Align 2X is written at index 26 on both sides.
-                ' Changing that constant moves this field.
-                vFields(NumberOfColumnInPin) = ConvertXPosition(dTempXLoc, sTempUOM, bTempBoolean, PanelSizeX)
+                vFields(26) = ConvertXPosition(dTempXLoc, sTempUOM, bTempBoolean, PanelSizeX)
                 UnitOfMeasure = sTempUOM
                 ExportBottomAlign2X = dTempXLoc
                 'Align 2Y

@@ -20,9 +20,9 @@ Partial Friend Class SOLRAZOFile
             ConvertXPosition = ConvertCoordnate(sUnitofMeasure, m_BoardUnitOfMeasure, dPanelX) - ConvertCoordnate(sUnitofMeasure, m_BoardUnitOfMeasure, dValue)
         End If
         'BoardSpacing
-        Dim dBoardSpacingMilKey As Double = ConvertCoordnate("MILS", m_BoardUnitOfMeasure, 800)
+        Dim dBoardSpacingMilKey As Double = ConvertCoordnate("MILS", m_BoardUnitOfMeasure, gcBoardSpacerOffset)
         'Board Offset
-        Dim dBoardOffsetMilKey As Double = ConvertCoordnate("MILS", m_BoardUnitOfMeasure, 2500)
+        Dim dBoardOffsetMilKey As Double = ConvertCoordnate("MILS", m_BoardUnitOfMeasure, gcAlignCameraOffsetX)
 
         ' Modes 0 and 1 add only the offset, and modes 2 and 3 add offset plus spacing. Continuing
         ' the example with unchanged units, mode 0 gives 4000 + 2500 = 6500 and mode 2 gives 7300.
@@ -60,9 +60,9 @@ Err:
         ConvertYPosition = ConvertCoordnate(sUnitofMeasure, m_BoardUnitOfMeasure, dPanelSizeY) - ConvertCoordnate(sUnitofMeasure, m_BoardUnitOfMeasure, dValue)
         'This only handles the default orientation originY on top
         'BoardSpacing
-        Dim dBoardSpacingMilKey As Double = ConvertCoordnate("MILS", m_BoardUnitOfMeasure, 800)
+        Dim dBoardSpacingMilKey As Double = ConvertCoordnate("MILS", m_BoardUnitOfMeasure, gcBoardSpacerOffset)
         'Board Offset
-        Dim dBoardOffsetMilKey As Double = ConvertCoordnate("MILS", m_BoardUnitOfMeasure, 200)
+        Dim dBoardOffsetMilKey As Double = ConvertCoordnate("MILS", m_BoardUnitOfMeasure, gcAlignCameraOffsetY)
 
         ' Unlike X, Y receives the spacing only in mode 3. Modes 0, 1 and 2 add just the offset,
         ' so the earlier 3500 becomes 3700 in modes 0 to 2 and 4500 in mode 3.

@@ -287,14 +287,11 @@ Partial Friend Class SOLRAZOFile
             saDefaultRange(19) = "200"
             saDefaultRange(20) = "True"
             saDefaultRange(21) = "5"
-            ' NumberOfColumnInBoard is 22 and NumberOfColumnInPin is 26, so they act here as plain
-            ' slots 22 and 26. Changing either constant moves these defaults and the matching
-            ' reads below.
-            saDefaultRange(NumberOfColumnInBoard) = "5"
+            saDefaultRange(22) = "5"
             saDefaultRange(23) = "0"
             saDefaultRange(24) = "False"
             saDefaultRange(25) = "3"
-            saDefaultRange(NumberOfColumnInPin) = "100K"
+            saDefaultRange(26) = "100K"
             saDefaultRange(27) = "200"
             saDefaultRange(28) = "True"
             saDefaultRange(29) = "5"
@@ -355,7 +352,7 @@ Partial Friend Class SOLRAZOFile
         vaDummy(19) = 0
         vaDummy(20) = 0
         vaDummy(21) = 0
-        vaDummy(NumberOfColumnInBoard) = 0
+        vaDummy(22) = 0
         vaDummy(23) = System.DBNull.Value
         vaDummy(24) = System.DBNull.Value
         vaDummy(25) = CInt(Val(saOptions(2)))
@@ -429,7 +426,7 @@ Partial Friend Class SOLRAZOFile
             vaTemp(12) = 0
             vaTemp(13) = 0
             vaTemp(14) = CInt(Val(saDefaultRange(21)))
-            vaTemp(15) = CInt(Val(saDefaultRange(NumberOfColumnInBoard)))
+            vaTemp(15) = CInt(Val(saDefaultRange(22)))
             vaTemp(16) = CInt(Val(saDefaultRange(23)))
 
             sRangeId = m_WorkstationDB.AddRange(vaTemp)
@@ -441,7 +438,7 @@ Partial Friend Class SOLRAZOFile
             vaTemp(2) = lRangeNumber
             vaTemp(3) = CBool(saDefaultRange(24))
             vaTemp(4) = saDefaultRange(25)
-            vaTemp(5) = saDefaultRange(NumberOfColumnInPin)
+            vaTemp(5) = saDefaultRange(26)
             vaTemp(6) = saDefaultRange(27)
             vaTemp(7) = CBool(saDefaultRange(28))
             vaTemp(8) = 0
