@@ -125,15 +125,15 @@ Partial Friend Class SOLRAZOFile
         ' affects the next lookup without a restart, at the cost of a registry round trip per
         ' code. A nonzero return means the key could not be opened, and the query and close are
         ' skipped because no handle was obtained.
-        lRetCode = RegOpenKeyEx(HKEY_LOCAL_MACHINE, "Software\Dorrovel", 0, 1, hKey)
-        If lRetCode = 0 Then
+        lRetCode = RegOpenKeyEx(HKEY_LOCAL_MACHINE, "Software\Dorrovel", 0, KEY_QUERY_VALUE, hKey)
+        If lRetCode = ERROR_SUCCESS Then
             ' The query writes into a preallocated buffer; 256 spaces set its capacity, and
             ' ExeNamelen passes that size in and receives the count actually written back.
             sExeName = Space(256)
             ExeNamelen = Len(sExeName)
-            lRetCode = RegQueryValueEx(hKey, "Software Mode", 0, 1, sExeName, ExeNamelen)
+            lRetCode = RegQueryValueEx(hKey, "Software Mode", 0, REG_SZ, sExeName, ExeNamelen)
 
-            If lRetCode = 0 Then
+            If lRetCode = ERROR_SUCCESS Then
                 ' For string data the returned length includes the terminating null character, so
                 ' one is subtracted; for a stored value of "M" the count is 2 and Left keeps just
                 ' "M". Stored text such as "M " with a trailing space does not equal "M" and
@@ -353,13 +353,13 @@ Partial Friend Class SOLRAZOFile
 
         ' This registry read repeats the one in the resistance lookup. Both must agree on key,
         ' value name and the one-character trim, or the two lookups will disagree about the mode.
-        lRetCode = RegOpenKeyEx(HKEY_LOCAL_MACHINE, "Software\Dorrovel", 0, 1, hKey)
-        If lRetCode = 0 Then
+        lRetCode = RegOpenKeyEx(HKEY_LOCAL_MACHINE, "Software\Dorrovel", 0, KEY_QUERY_VALUE, hKey)
+        If lRetCode = ERROR_SUCCESS Then
             sExeName = Space(256)
             ExeNamelen = Len(sExeName)
-            lRetCode = RegQueryValueEx(hKey, "Software Mode", 0, 1, sExeName, ExeNamelen)
+            lRetCode = RegQueryValueEx(hKey, "Software Mode", 0, REG_SZ, sExeName, ExeNamelen)
 
-            If lRetCode = 0 Then
+            If lRetCode = ERROR_SUCCESS Then
                 sMode = Left(sExeName, ExeNamelen - 1)
             Else
                 sMode = ""
