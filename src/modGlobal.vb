@@ -15,7 +15,7 @@ Module modGlobal
     ''' Main fills its ExportBoardPath, ExportBoardCurrentPath and ExportCADPath before the wizard
     ''' opens, and sets it to Nothing once the wizard returns.
     ''' </summary>
-    Public SOLRAZOFileClass As SOLRAZOFile 'creates an instance of cSOLRAZOReader
+    Public SOLRAZOFileClass As SOLRAZOFile 'the instance of SOLRAZOFile
     'alignment camera offset from translate line
     Public Const gcAlignCameraOffsetX As Short = 2500 '0.100"
     Public Const gcAlignCameraOffsetY As Short = 200
@@ -94,7 +94,7 @@ Module modGlobal
                 DisplayError("SOLRAZO IMPORT", "Unable to create open " & SOLRAZOFileClass.ExportBoardPath)
             End If
 
-            'Clean up cSOLRAZOReader
+            'Clean up SOLRAZOFileClass
             SOLRAZOFileClass = Nothing
 
         Catch ex As Exception
